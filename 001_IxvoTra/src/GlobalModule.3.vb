@@ -406,7 +406,7 @@ Lp1:
             objPWDStream = New StreamWriter(strPWDFile, False, System.Text.Encoding.Default)
             objPWDStream.WriteLine(tmpPassword)
             objPWDStream.Close()
-            DeclareRegistry.gf_SaveRegSetting("AS100", "GENERAL", "PWD", tmpPassword)
+            BQUserManagment100.DeclareRegistry.gf_SaveRegSetting("AS100", "GENERAL", "PWD", tmpPassword)
             ' The connection string is switched to Jet on gs_TempDBDir using the plain,
             ' unencrypted password.
             gDeclartion.gs_ConnectString = "Provider=Microsoft.Jet.OLEDB.4.0;" & "Data Source=" & gDeclartion.gs_TempDBDir & ";" & "Jet OLEDB:Database Password=" & strnewpwd

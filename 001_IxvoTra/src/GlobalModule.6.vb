@@ -1,6 +1,6 @@
 #Region " Imports "
 
-Imports IxvoTra.BQInstrument100.TimeLockRegLic
+Imports BQUserManagment100.TimeLockRegLic
 Imports IxvoTra.BQInstrument100.MetaDataNETWrapper
 Imports IxvoTra.BQInstrument100.EncryptionNET
 Imports IxvoTra.BQInstrument100.TimeLockNET
@@ -128,43 +128,6 @@ Partial Module GlobalModule
 
 #Region "Sort Settings Subprocedures"
 
-    Public Sub gp_SortFromRegistry(ByRef GridtoSort As UltraGrid, ByVal frmName As String, ByVal RecordSource As String, ByVal RecordSort As String, Optional ByVal sortCol As String = "")
-        On Error Resume Next
-        Dim RecSource As String = ""
-        Dim strSortDir As String
-
-        strSortDir = "ASC"
-
-        If Not IsDBNull(gf_RegistryRetrieveItem(frmName, RecordSource)) Then
-            RecSource = gf_RegistryRetrieveItem(frmName, RecordSource)
-        Else
-            'nothing will be inside of the section if none were saved
-            Exit Sub
-        End If
-
-        If Not IsDBNull(gf_RegistryRetrieveItem(frmName, RecordSort)) Then
-            strSortDir = gf_RegistryRetrieveItem(frmName, RecordSort)
-        End If
-
-
-        If strSortDir = "" Then strSortDir = "ASC"
-
-        If Trim(RecSource) = "" Then
-            If sortCol = "" Then
-                RecSource = GridtoSort.DisplayLayout.Bands(0).Columns(0).Key
-            Else
-                RecSource = sortCol
-            End If
-        End If
-
-        If UCase(strSortDir) = "ASC" Then
-            GridtoSort.DisplayLayout.Bands(0).Columns.Item(RecSource).SortIndicator = SortIndicator.Ascending
-        Else
-            GridtoSort.DisplayLayout.Bands(0).Columns.Item(RecSource).SortIndicator = SortIndicator.Descending
-        End If
-
-
-    End Sub
 
 #End Region
 
@@ -341,7 +304,7 @@ Partial Module GlobalModule
         End If
 
 
-        If gf_ValidateLicenseKey(cnGlobal, gs_CoName, "AS09", "VelroVio Assistant", "2009V100", strLicenseString) = -1 Then
+        If gf_ValidateLicenseKey(gs_CoName, "AS09", "VelroVio Assistant", "2009V100", strLicenseString) = -1 Then
 
             If gl_NumofEmp > gvi_NumOfPaidUsers Then
                 'We just downgraded to the Express Version

@@ -313,7 +313,8 @@ Partial Module GlobalModule
                     If Not MessageOnly Then
                         If UpdatePresente = True Then
                             Dim BytesWritten As Long
-                            BytesWritten = CopyFile(gs_AutoUpdateFolder & "\AssistantUpdate.exe", Application.StartupPath & "\AssistantUpdate.exe", 0)    'copy to Program Files from the update folder
+                            File.Copy(gs_AutoUpdateFolder & "\AssistantUpdate.exe", Application.StartupPath & "\AssistantUpdate.exe", True)    'copy to Program Files from the update folder
+                            BytesWritten = 1
                             If BytesWritten Then
                                 gf_SaveRegSetting("AS100", "GENERAL", "RunUpdate", "1")
                                 MessageBox.Show("Download from Network completed successfully!", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -442,7 +443,8 @@ Partial Module GlobalModule
                 msg.pbProg.Value = msg.pbProg.Maximum
                 If gs_AutoUpdateFolder <> "" Then
                     If File.Exists(gs_AutoUpdateFolder & "\AssistantUpdate.exe") = True Then
-                        BytesWritten = CopyFile(gs_AutoUpdateFolder & "\AssistantUpdate.exe", AppPath & "\AssistantUpdate.exe", 0) 'AppPath contains the path of the current installation
+                        File.Copy(gs_AutoUpdateFolder & "\AssistantUpdate.exe", AppPath & "\AssistantUpdate.exe", True) 'AppPath contains the path of the current installation
+                        BytesWritten = 1
                         If BytesWritten Then
                             gf_SaveRegSetting("AS100", "GENERAL", "RunUpdate", "1")
                         End If

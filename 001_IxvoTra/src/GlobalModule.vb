@@ -65,7 +65,7 @@ Partial Module GlobalModule
         If gi_askforDatafile = 0 Then
             gp_GetCompanyInfo()
             objSplash.pbar.Value = 20
-            If gf_CheckLicensing(cnGlobal, gs_CoName, "AS09", "VelroVio Assistant", "2009V100") = -1 Then
+            If gf_CheckLicensing(gs_CoName, "AS09", "VelroVio Assistant", "2009V100", gf_StoredLicenseKey("AS09"), "") = 0 Then
                 If gl_NumofEmp > gvi_NumOfPaidUsers Then
                     gi_ForceLogin = -1
                 End If
@@ -127,7 +127,7 @@ Partial Module GlobalModule
                 FrmPassword.DefInstance.ShowDialog()
                 If LoginSucess Then
 
-                    If frm_MainApp Is Nothing Then frm_MainApp = New frmMain
+                    If frm_MainApp Is Nothing Then frm_MainApp = My.Forms.frmMain
 
                     frm_MainApp.Show()
 
@@ -147,7 +147,7 @@ Partial Module GlobalModule
                 End If
             Else
                 lCounter = -1
-                If frm_MainApp Is Nothing Then frm_MainApp = New frmMain
+                If frm_MainApp Is Nothing Then frm_MainApp = My.Forms.frmMain
 
                 If gf_GetRegSetting("AS100", "GENERAL", "Auto_Update", "0") = "1" Then
 
@@ -370,7 +370,7 @@ Partial Module GlobalModule
         Dim c As Integer, temp As String, tempLen As Integer
         temp = Space(80)
         tempLen = Len(temp)
-        Call GetComputerName(temp, tempLen)
+        temp = Environment.MachineName & Chr(0)
         '
         c = InStr(temp, Chr(0))
         If c > 0 Then

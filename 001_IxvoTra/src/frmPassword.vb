@@ -49,11 +49,11 @@ Public Class frmPassword
         ' These values go through gf_SaveRegSetting under section "AS100" and this form's name.
         ' The OK path writes through gp_WritetoReg instead.
         If chkremember.CheckState = CheckState.Checked Then
-			DeclareRegistry.gf_SaveRegSetting("AS100", Me.Name, "LastUserID", txtid.Text.Trim.ToUpper)
-			DeclareRegistry.gf_SaveRegSetting("AS100", Me.Name, "chkRemember", "1")
+			BQUserManagment100.DeclareRegistry.gf_SaveRegSetting("AS100", Me.Name, "LastUserID", txtid.Text.Trim.ToUpper)
+			BQUserManagment100.DeclareRegistry.gf_SaveRegSetting("AS100", Me.Name, "chkRemember", "1")
 		Else
-			DeclareRegistry.gf_SaveRegSetting("AS100", Me.Name, "LastUserID", "")
-			DeclareRegistry.gf_SaveRegSetting("AS100", Me.Name, "chkRemember", "0")
+			BQUserManagment100.DeclareRegistry.gf_SaveRegSetting("AS100", Me.Name, "LastUserID", "")
+			BQUserManagment100.DeclareRegistry.gf_SaveRegSetting("AS100", Me.Name, "chkRemember", "0")
 		End If
 
 		' The shared connection is closed before End, because End stops the process without

@@ -1,6 +1,5 @@
 Option Explicit On
 
-Imports Outlook = Microsoft.Office.Interop.Outlook
 Imports Infragistics.Win.UltraWinSchedule
 Imports Infragistics.Win.UltraWinEditors
 Imports Infragistics.Win.UltraWinToolbars
@@ -583,7 +582,7 @@ Partial Public Class frmappointmentdialog
         Band0.Columns("ActivityDescription").Width = 180
         Band0.Columns("ActivityBillable").Header.Caption = "Billable"
         Band0.Columns("ActivityBillable").Width = 60
-        Band0.Columns("ActivityBillable").Style = ColumnStyle.CheckBox
+        Band0.Columns("ActivityBillable").Style = Infragistics.Win.UltraWinGrid.ColumnStyle.CheckBox
         Band0.Columns("ActivityBillable").Header.Appearance.TextHAlign = HAlign.Center
         Band0 = Nothing
         fp_SetGridlayout(e)

@@ -773,7 +773,7 @@ Partial Public Class frmappointmentdialog
             fd_TotalTime = fd_TotalTime + txtduration.Text
             ' The main form is created if missing so that the total label can be updated.
             If frm_MainApp Is Nothing Then
-                frm_MainApp = New frmMain
+                frm_MainApp = My.Forms.frmMain
             End If
             frm_MainApp.lblTotHrs.Text = FormatNumber(fd_TotalTime, 2, TriState.False, TriState.True)
             MakeTimeEntry = ""

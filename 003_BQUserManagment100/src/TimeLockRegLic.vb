@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 ''' Shared license state. The check functions below fill in the product code, edition, name and
 ''' paid-user count, and the rest of the program reads them from here.
 ''' </summary>
-Module TimeLockRegLic
+Public Module TimeLockRegLic
     Public gs_ProdCode As String
     Public gs_ProdFlavor As String
     Public gs_ProdName As String

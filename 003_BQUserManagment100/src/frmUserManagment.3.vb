@@ -3,7 +3,6 @@ Imports System.ComponentModel
 Partial Public Class frmUserManagment
     Inherits System.Windows.Forms.Form
 
-    Public Property gs_Provider As String
 
     Private Sub grdSummary_InitializeLayout(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs) Handles grdSummary.InitializeLayout
 

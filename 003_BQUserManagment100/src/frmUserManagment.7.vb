@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 Imports Infragistics.Win.UltraWinGrid
 Imports Infragistics.Win.UltraWinToolbars
 Imports BQTimeLock100Net
-Imports BQTimeLock100Net.TimeLockRegLic
+Imports BQUserManagment100.TimeLockRegLic
 Imports BQUserManagment100.mdlGProc
 Imports Infragistics.Win
 Imports Infragistics.Win.UltraWinTabControl

@@ -4,14 +4,14 @@ Namespace BQConnections
     ''' one-argument constructor is used.
     ''' </summary>
     Public Class BQConnection
-        Protected _DatabaseType As IxvoTra.BQEnums.DataBaseType = BQEnums.DataBaseType.MSAccess
+        Protected _DatabaseType As BQTimeEntry.DataBaseType = BQTimeEntry.DataBaseType.MSAccess
         Protected _ConnectionString As String = String.Empty
 
-        Public Sub New(ByVal DatabaseType As IxvoTra.BQEnums.DataBaseType)
+        Public Sub New(ByVal DatabaseType As BQTimeEntry.DataBaseType)
             _DatabaseType = DatabaseType
         End Sub
 
-        Public Sub New(ByVal DatabaseType As IxvoTra.BQEnums.DataBaseType, ByVal ConnectionString As String)
+        Public Sub New(ByVal DatabaseType As BQTimeEntry.DataBaseType, ByVal ConnectionString As String)
             _DatabaseType = DatabaseType
             _ConnectionString = ConnectionString
         End Sub

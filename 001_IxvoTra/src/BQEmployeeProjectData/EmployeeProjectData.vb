@@ -31,7 +31,7 @@ Namespace BQEmployeeProjectData
         Private _lastUpdated As DateTime = Now
 
         Private _Connection As OleDb.OleDbConnection = Nothing
-        Private _DatabaseType As BQEnums.DataBaseType = BQEnums.DataBaseType.MSAccess
+        Private _DatabaseType As BQTimeEntry.DataBaseType = BQTimeEntry.DataBaseType.MSAccess
 
         Private _ds_EmployeeProjectData As DataSet = Nothing
         Private _dt_EmployeeProjectData As DataTable = Nothing
@@ -42,7 +42,7 @@ Namespace BQEmployeeProjectData
 
 #Region "Public Properties"
 
-        Public Sub New(ByVal connection As OleDb.OleDbConnection, ByVal databaseType As BQEnums.DataBaseType)
+        Public Sub New(ByVal connection As OleDb.OleDbConnection, ByVal databaseType As BQTimeEntry.DataBaseType)
             _Connection = connection
             _DatabaseType = databaseType
             _ds_EmployeeProjectData = New DataSet()
@@ -126,8 +126,8 @@ Namespace BQEmployeeProjectData
             End Get
         End Property
 
-        Public WriteOnly Property DatabaseType() As BQEnums.DataBaseType
-            Set(ByVal Value As BQEnums.DataBaseType)
+        Public WriteOnly Property DatabaseType() As BQTimeEntry.DataBaseType
+            Set(ByVal Value As BQTimeEntry.DataBaseType)
                 _DatabaseType = Value
             End Set
         End Property
@@ -292,7 +292,7 @@ Namespace BQEmployeeProjectData
             Try
                 ' Access takes the key as a Guid parameter; other databases get its text wrapped
                 ' in braces.
-                If _DatabaseType = BQEnums.DataBaseType.MSAccess Then
+                If _DatabaseType = BQTimeEntry.DataBaseType.MSAccess Then
                     lineValue = New Guid(_LineID.ToString())
                 Else
                     lineValue = "{" & _LineID.ToString() & "}"

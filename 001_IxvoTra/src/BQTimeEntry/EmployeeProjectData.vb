@@ -30,7 +30,7 @@ Namespace BQTimeEntry
         Private _lastUpdated As Date = TimeZone.CurrentTimeZone.ToUniversalTime(Now)
 
         Private _Connection As OleDb.OleDbConnection = Nothing
-        Private _DatabaseType As DataBaseType = DataBaseType.MSAccess
+        Private _DatabaseType As DataBaseType = BQTimeEntry.DataBaseType.MSAccess
         Private _ds_EmployeeProjectData As DataSet = Nothing
         Private _dt_EmployeeProjectData As DataTable = Nothing
         Private _da_EmployeeProjectData As OleDbDataAdapter = Nothing
@@ -288,7 +288,7 @@ Namespace BQTimeEntry
         ''' If LineID is Nothing, ToString throws before the Try.
         ''' </summary>
         Public Function DeleteRecord() As Boolean
-            If _DatabaseType = DataBaseType.MSAccess Then
+            If _DatabaseType = BQTimeEntry.DataBaseType.MSAccess Then
                 _DelQuery = _DelQuery & "{" & _LineID.ToString & "}"
             Else
                 _DelQuery = _DelQuery & "'{" & _LineID.ToString & "}'"
