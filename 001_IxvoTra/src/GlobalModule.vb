@@ -22,7 +22,7 @@ Partial Module GlobalModule
         gs_Major = System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileMajorPart
         gs_Minor = System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileMinorPart
         '  Validate Application Path & Help File
-        AppPath = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\"))
+        AppPath = Application.StartupPath
         gsHelpFilePath = AppPath & "\BQAssistant10.chm"
 
         gi_askforDatafile = 0
@@ -101,7 +101,7 @@ Partial Module GlobalModule
 
             objSplash.Refresh()
             objSplash.pbar.Value = 30
-            If gf_GetfromReg("software\BRINOMEX\AS100", "Firstload") = "1" Then
+            If gf_GetfromReg("software\BRINOMEX\AS100", "FirstLoad") = "1" Then
                 objSyncFrm = New frmSyncPrompt()
                 objSyncFrm.ShowDialog()
             ElseIf gf_GetfromReg("software\BRINOMEX\AS100", "ChkSync") = 1 Then

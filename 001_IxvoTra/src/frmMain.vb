@@ -50,7 +50,7 @@ Public Class frmMain
             UltraExplorerBar1.Controls.Add(link)
         Next
 
-        Dim options As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 64, .Padding = New Padding(4)}
+        Dim options As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 72, .Padding = New Padding(4)}
         chkFlag1.Text = "Flag 1"
         chkFlag2.Text = "Flag 2"
         chkFlag3.Text = "Flag 3"

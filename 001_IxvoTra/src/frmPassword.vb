@@ -252,7 +252,7 @@ Dim ff As frmMain
                 Label1.Text = vbTab & gDeclartion.frm_MainApp.cmbDatabase.Text
             ElseIf gDeclartion.frm_MainApp.rbAccess.Checked = True Then
                 If gDeclartion.frm_MainApp.txtDataPath.Text <> "" Then
-                    Label1.Text = gDeclartion.frm_MainApp.txtDataPath.Text.Substring(0, 17) & ".." & gDeclartion.frm_MainApp.txtDataPath.Text.Substring(gDeclartion.gs_DBDir.LastIndexOf("\"))
+                    Label1.Text = gDeclartion.frm_MainApp.txtDataPath.Text.Substring(0, 17) & ".." & gDeclartion.frm_MainApp.txtDataPath.Text.Substring(gDeclartion.gs_DBDir.LastIndexOfAny("\/".ToCharArray))
                 End If
             End If
 
@@ -261,7 +261,7 @@ Dim ff As frmMain
             ' part from the last backslash on. For example, a 60-character path ending in
             ' "\Main.mdb" shows 17 characters, then "..\Main.mdb".
             If gDeclartion.gs_DBDir.Length > 50 Then
-                Label1.Text = gDeclartion.gs_DBDir.Substring(0, 17) & ".." & gDeclartion.gs_DBDir.Substring(gDeclartion.gs_DBDir.LastIndexOf("\"))
+                Label1.Text = gDeclartion.gs_DBDir.Substring(0, 17) & ".." & gDeclartion.gs_DBDir.Substring(gDeclartion.gs_DBDir.LastIndexOfAny("\/".ToCharArray))
             Else
                 Label1.Text = gDeclartion.gs_DBDir
 

@@ -69,7 +69,7 @@ Partial Public Class frmappointmentdialog
             projPath = System.Windows.Forms.Application.ExecutablePath
             ' Keeps the directory of the executable without its trailing backslash, so the list
             ' file is always read from beside the program.
-            projPath = projPath.Substring(0, projPath.LastIndexOf("\"))
+            projPath = projPath.Substring(0, projPath.LastIndexOfAny("\/".ToCharArray))
             eFileName = projPath & "\HotList.dat"
 
 

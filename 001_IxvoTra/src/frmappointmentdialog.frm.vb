@@ -223,7 +223,7 @@ Partial Public Class frmappointmentdialog
                 txtSubject.Focus()
                 Exit Sub
             End If
-            sPath = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\"))
+            sPath = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOfAny("\/".ToCharArray))
             s_Description = sPath & "\" & "Hotlist.dat"
             MyDataTimecard = ""
             Try
@@ -252,7 +252,7 @@ Partial Public Class frmappointmentdialog
                 Else
                     objStreamWriter.Write(MyDataTimecard)
                     objStreamWriter.Close()
-                    Exit Sub
+                    Exit Try
                 End If
 
                 Dim bFound As Boolean = False
@@ -356,8 +356,8 @@ Partial Public Class frmappointmentdialog
                 MessageBox.Show(strReturn, "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
                 ' The appointment is flagged only when strReturn is empty.
-                Me.Close()
                 Me.Set_IsinBQ_Flag(True)
+                Me.Close()
             End If
         Catch ex As Exception
             gp_ExceptionHandler(ex, False, "cmdAddTimeEntryFromAppointmentDialog", True)

@@ -13,8 +13,8 @@ Public Class frmsplash
         ClientSize = New Size(420, 160)
         BackColor = Color.FromArgb(191, 219, 255)
         ShowInTaskbar = False
-        Dim title As New Label With {.Text = "VelroVio Assistant 2009", .Font = New Font("Arial", 18, FontStyle.Bold), .AutoSize = True, .Location = New Point(24, 36), .BackColor = Color.Transparent}
-        Dim status As New Label With {.Text = "Starting...", .AutoSize = True, .Location = New Point(26, 84), .BackColor = Color.Transparent}
+        Dim title As New Label With {.Text = "VelroVio Assistant 2009", .Font = New Font("Arial", 18, FontStyle.Bold), .AutoSize = True, .Location = New Point(24, 36)}
+        Dim status As New Label With {.Text = "Starting...", .AutoSize = True, .Location = New Point(26, 84)}
         pbar.SetBounds(24, 112, 372, 18)
         Controls.AddRange(New Control() {title, status, pbar})
     End Sub

@@ -492,7 +492,7 @@ Public Class frmGroupNew
 
 
         sPath = System.Windows.Forms.Application.ExecutablePath
-        sInAppName = sPath.Substring(0, System.Windows.Forms.Application.ExecutablePath.LastIndexOf("\"))
+        sInAppName = sPath.Substring(0, System.Windows.Forms.Application.ExecutablePath.LastIndexOfAny("\/".ToCharArray))
         ' gsHelpFilePath is appended with no separator, so it must start with "\". For example,
         ' C:\App\bq.exe with "\Help.chm" gives C:\App\Help.chm.
         sHelpFile = sInAppName & gsHelpFilePath

@@ -1225,7 +1225,7 @@ Err_Handler:
 
             ' This is the executable's folder without a trailing backslash, so gsGroupHelpFilePath
             ' must begin with a separator. For ...\Bin\App.exe it yields ...\Bin.
-            lsAppPath = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\"))
+            lsAppPath = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOfAny("\/".ToCharArray))
             lsHelpFile = lsAppPath & gsGroupHelpFilePath
             liMapID = sGroupHelpMapID.ToString
 
@@ -1608,7 +1608,7 @@ Err_Handler:
             Dim lsHelpFile As String
             Dim liMapID As String
 
-            lsAppPath = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\"))
+            lsAppPath = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOfAny("\/".ToCharArray))
 
             lsHelpFile = lsAppPath & gsGroupHelpFilePath
             liMapID = "334"

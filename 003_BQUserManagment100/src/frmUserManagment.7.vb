@@ -139,7 +139,7 @@ Partial Public Class frmUserManagment
                 ' Folder of the running exe without a trailing separator, e.g. "C:\App\bq.exe"
                 ' gives "C:\App", so gsHelpFilePath must begin with "\" here.
                 sAppPath = Application.ExecutablePath.Substring _
-                            (0, Application.ExecutablePath.LastIndexOf("\"))
+                            (0, Application.ExecutablePath.LastIndexOfAny("\/".ToCharArray))
                 sHFileName = sAppPath & gsHelpFilePath
                 sContext = gsDwData
                 sTimeContext = ""
@@ -228,7 +228,7 @@ Partial Public Class frmUserManagment
         Dim sHFileName As String
 
         sAppPath = Application.ExecutablePath.Substring _
-        (0, Application.ExecutablePath.LastIndexOf("\"))
+        (0, Application.ExecutablePath.LastIndexOfAny("\/".ToCharArray))
         sHFileName = sAppPath & gsHelpFilePath
 
         ' HelpIndex is passed as the topic ID; errors go to gp_ErrHandler instead of being raised.

@@ -197,7 +197,7 @@ Namespace Global.Infragistics.Win.UltraWinTabControl
         Public Sub EndInit() Implements ISupportInitialize.EndInit
         End Sub
         ''' <summary>The designer adds the pages here; they show once Tabs takes them.</summary>
-        Public Shadows ReadOnly Property Controls() As ControlCollection
+        Public Shadows ReadOnly Property Controls() As Control.ControlCollection
             Get
                 Return holder.Controls
             End Get

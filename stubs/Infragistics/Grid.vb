@@ -836,7 +836,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
                         MyBase.Columns.Add(col)
                     Next
                 End If
-                RaiseEvent InitializeLayout(Me, New InitializeLayoutEventArgs(_layout))
+                If _table IsNot Nothing Then RaiseEvent InitializeLayout(Me, New InitializeLayoutEventArgs(_layout))
                 For Each c As UltraGridColumn In _layout.Bands(0).Columns
                     ApplyColumn(c)
                 Next
@@ -1206,7 +1206,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
                 End If
                 _table = TryCast(value, DataTable)
                 _layout.Bind(_table)
-                RaiseEvent InitializeLayout(Me, New InitializeLayoutEventArgs(_layout))
+                If _table IsNot Nothing Then RaiseEvent InitializeLayout(Me, New InitializeLayoutEventArgs(_layout))
                 Fill()
             End Set
         End Property

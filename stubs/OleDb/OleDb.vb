@@ -89,10 +89,10 @@ Namespace Global.System.Data.OleDb
             Dim file As String = DataSource
             If Not IO.File.Exists(file) Then Throw New OleDbException("Could not find file '" & file & "'.", OleDbException.Failed, Nothing)
             Inner = Provider.CreateConnection()
-            Inner.ConnectionString = "Data Source=" & file & ";Version=3;Default Timeout=30"
+            Inner.ConnectionString = "Data Source=" & file & ";Version=3;Default Timeout=30;Journal Mode=WAL"
             Inner.Open()
             Using c As DbCommand = Inner.CreateCommand()
-                c.CommandText = "PRAGMA busy_timeout=30000; PRAGMA journal_mode=WAL;"
+                c.CommandText = "PRAGMA busy_timeout=30000;"
                 c.ExecuteNonQuery()
             End Using
         End Sub

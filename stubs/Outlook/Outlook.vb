@@ -69,7 +69,9 @@ Namespace Global.Outlook
                 f.AcceptButton = ok
                 f.Controls.AddRange(New Control() {list, ok})
                 If IO.Directory.Exists(StorePath) Then
-                    For Each file As String In IO.Directory.GetFiles(StorePath, "*.txt")
+                    Dim files As String() = IO.Directory.GetFiles(StorePath, "*.txt")
+                    Array.Sort(files)
+                    For Each file As String In files
                         list.Items.Add(IO.Path.GetFileNameWithoutExtension(file))
                     Next
                 End If
