@@ -775,6 +775,8 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Private _table As DataTable
         Private ReadOnly _layout As UltraGridLayout
         Private _lastRow As Integer = -1
+        Private _dirtyRow As Integer = -1
+        Private _original As Object()
         Private _applying As Boolean
         Public UseOsThemes As DefaultableBoolean
         Public UseFlatMode As DefaultableBoolean
@@ -977,7 +979,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         ''' <summary>Ends the edit in progress and commits it to the table.</summary>
         Public Sub UpdateData()
             EndEdit()
-            If _table IsNot Nothing AndAlso BindingContext IsNot Nothing Then BindingContext(_table.DefaultView).EndCurrentEdit()
+            If CurrentCell IsNot Nothing Then CommitRow(CurrentCell.RowIndex)
         End Sub
 
         Public Sub PerformAction(ByVal action As UltraGridAction)
@@ -1106,6 +1108,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
 
         Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
             MyBase.OnCellBeginEdit(e)
+            If _dirtyRow <> e.RowIndex AndAlso _table IsNot Nothing AndAlso e.RowIndex < _table.DefaultView.Count Then _original = _table.DefaultView(e.RowIndex).Row.ItemArray
             If Not e.Cancel Then RaiseEvent AfterEnterEditMode(Me, EventArgs.Empty)
         End Sub
 
@@ -1126,19 +1129,24 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             If IsCurrentCellDirty AndAlso TypeOf CurrentCell Is DataGridViewCheckBoxCell Then CommitEdit(DataGridViewDataErrorContexts.Commit)
         End Sub
 
-        Protected Overrides Sub OnRowValidating(ByVal e As DataGridViewCellCancelEventArgs)
-            MyBase.OnRowValidating(e)
-            If _table IsNot Nothing AndAlso e.RowIndex < _table.DefaultView.Count AndAlso IsRowDirty(e.RowIndex) Then
-                Dim args As New CancelableRowEventArgs With {.Row = Rows(e.RowIndex)}
-                RaiseEvent BeforeRowUpdate(Me, args)
-                e.Cancel = args.Cancel
-            End If
+        ''' <summary>A row left with edits in progress: BeforeRowUpdate, and the edits undone when it is cancelled.</summary>
+        Protected Overrides Sub OnRowLeave(ByVal e As DataGridViewCellEventArgs)
+            CommitRow(e.RowIndex)
+            MyBase.OnRowLeave(e)
         End Sub
 
-        Private Function IsRowDirty(ByVal index As Integer) As Boolean
-            Dim v As DataRowView = _table.DefaultView(index)
-            Return v.IsEdit OrElse v.Row.RowState = DataRowState.Modified OrElse v.Row.RowState = DataRowState.Added
-        End Function
+        Private Sub CommitRow(ByVal index As Integer)
+            If _table Is Nothing OrElse index <> _dirtyRow OrElse index >= _table.DefaultView.Count Then Return
+            _dirtyRow = -1
+            Dim args As New CancelableRowEventArgs With {.Row = Rows(index)}
+            RaiseEvent BeforeRowUpdate(Me, args)
+            If args.Cancel Then _table.DefaultView(index).Row.ItemArray = _original
+        End Sub
+
+        Protected Overrides Sub OnCellValueChanged(ByVal e As DataGridViewCellEventArgs)
+            MyBase.OnCellValueChanged(e)
+            If e.RowIndex >= 0 Then _dirtyRow = e.RowIndex
+        End Sub
 
         Protected Overrides Sub OnSorted(ByVal e As EventArgs)
             MyBase.OnSorted(e)
