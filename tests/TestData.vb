@@ -1,5 +1,7 @@
 Imports IxvoTra
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>A company data file made from stubs/company.sql, with the program pointed at it.</summary>
 Friend Module TestData
 
@@ -19,6 +21,24 @@ Friend Module TestData
         cmd.CommandText = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "company.sql"))
         cmd.ExecuteNonQuery()
         Return path
+    End Function
+
+    ''' <summary>An open connection of the program's own OleDb classes on the file.</summary>
+    Public Function OpenConnection(ByVal path As String) As Object
+        Dim type = GetType(GlobalModule).Assembly.GetType("System.Data.OleDb.OleDbConnection")
+        Dim conn As Object = Activator.CreateInstance(type, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & path)
+        conn.Open()
+        Return conn
+    End Function
+
+    ''' <summary>Runs a routine that is not public, as the form's own event would.</summary>
+    Public Function Run(ByVal target As Object, ByVal name As String, ParamArray args As Object()) As Object
+        Dim m = target.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
+        Try
+            Return m.Invoke(target, args)
+        Catch ex As Reflection.TargetInvocationException
+            Throw ex.InnerException
+        End Try
     End Function
 
     Public Function Scalar(ByVal sql As String) As Object

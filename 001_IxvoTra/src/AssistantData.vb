@@ -116,7 +116,7 @@ Partial Module GlobalModule
             Case "% COMPLETE"
                 Return item.PercentComplete = Val(value)
             Case "DUEDATE"
-                Return item.DueDate.Date >= CDate(value).Date
+                Return item.DueDate.Year < 4501 AndAlso item.DueDate.Date >= CDate(value).Date
         End Select
         Return True
     End Function

@@ -801,7 +801,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             _layout = New UltraGridLayout(Me)
             AllowUserToAddRows = False
             AllowUserToDeleteRows = False
-            AutoGenerateColumns = True
+            AutoGenerateColumns = False
             RowHeadersWidth = 24
             BackgroundColor = SystemColors.Window
         End Sub
@@ -829,8 +829,10 @@ Namespace Global.Infragistics.Win.UltraWinGrid
                 _table = TryCast(value, DataTable)
                 _lastRow = -1
                 _layout.Bind(_table)
+                MyBase.DataSource = Nothing
+                MyBase.Columns.Clear()
                 MyBase.DataSource = If(_table Is Nothing, Nothing, _table.DefaultView)
-                If _table IsNot Nothing AndAlso MyBase.Columns.Count = 0 Then
+                If _table IsNot Nothing Then
                     For Each dc As DataColumn In _table.Columns
                         Dim col As DataGridViewColumn = If(dc.DataType Is GetType(Boolean), New DataGridViewCheckBoxColumn(), CType(New DataGridViewTextBoxColumn(), DataGridViewColumn))
                         col.Name = dc.ColumnName

@@ -1,0 +1,66 @@
+Imports IxvoTra
+
+''' <summary>The Outlook sync: the three loaders into AssistantDB, and the main window's list.</summary>
+Public Class SyncTests
+
+    Private Sub NewStore()
+        Dim store = IO.Path.Combine(IO.Path.GetTempPath(), "outlook-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(store)
+        IO.File.WriteAllText(IO.Path.Combine(store, "Calendar.txt"),
+            "EntryID: A1" & vbLf & "Subject: Design review" & vbLf & "Start: 2026-12-15 09:00" & vbLf & "End: 2026-12-15 10:30" & vbLf & vbLf &
+            "EntryID: A2" & vbLf & "Subject: Client call" & vbLf & "Start: 2026-12-16 14:00" & vbLf & "End: 2026-12-16 15:00" & vbLf & "ISInBQ: Yes" & vbLf & vbLf &
+            "EntryID: A3" & vbLf & "Subject: Old meeting" & vbLf & "Start: 2026-10-01 09:00" & vbLf & "End: 2026-10-01 10:00" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(store, "Contacts.txt"),
+            "EntryID: C1" & vbLf & "FullName: Ann Lee" & vbLf & vbLf & "EntryID: C2" & vbLf & "FullName: Bob Ray" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(store, "Tasks.txt"),
+            "EntryID: T1" & vbLf & "Subject: Send invoice" & vbLf & "Status: Completed" & vbLf & vbLf &
+            "EntryID: T2" & vbLf & "Subject: Draft report" & vbLf & "Status: In Progress" & vbLf)
+        DeclareRegistry.gp_WritetoReg("software\BRINOMEX\AS100", "OutlookStore", store)
+        Dim db = NewDataFilePath("assistant")
+        GlobalModule.gf_CreateNewFile(db)
+        gDeclartion.AssistantDBConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db
+        gDeclartion.ld_StaticStartDate = #12/15/2026 8:00:00 AM#
+        gDeclartion.ld_staticEndDate = #12/16/2026#
+        gDeclartion.gs_Taskcriteria = "[Status]='Completed'"
+    End Sub
+
+    Private Function Count(ByVal table As String) As Integer
+        Dim conn As Object = OpenConnection(gDeclartion.AssistantDBConnString.Substring(gDeclartion.AssistantDBConnString.IndexOf("=", 20) + 1))
+        Dim rows = GlobalModule.gf_GetDataTable(conn, "SELECT * FROM " & table, 0, 0, 100, True).Rows.Count
+        conn.Close()
+        Return rows
+    End Function
+
+    <Fact>
+    Public Sub SyncStoresTheItemsInRangeOnceAndTheMainWindowListsThem()
+        NewStore()
+        For i As Integer = 1 To 2
+            Assert.True(GlobalModule.gp_LoadOutlookAppointmentRecords("Calendar"))
+            Assert.True(GlobalModule.gp_LoadOutlookContactsRecords("Contacts"))
+            Assert.True(GlobalModule.gp_LoadOutlookTaskRecords("Tasks"))
+        Next
+        Assert.Equal(2, Count("Appointments"))
+        Assert.Equal(2, Count("Contacts"))
+        Assert.Equal(1, Count("Tasks"))
+        gDeclartion.frm_MainApp = New frmMain
+        frmMain.gp_LoadAppointments("")
+        Dim view = CType(gDeclartion.frm_MainApp.grdAppointments.DataSource, DataView)
+        Assert.Equal(2, view.Count)
+        Assert.Equal("A1", view(0)("DataKey"))
+        Assert.True(CBool(view(1)("IsInBQ")))
+        gDeclartion.frm_MainApp = Nothing
+    End Sub
+
+    <Fact>
+    Public Sub TaskCriteriaChooseByStatusPriorityPercentAndDueDate()
+        NewStore()
+        Dim ns = CreateObject("Outlook.Application").GetNamespace("MAPI")
+        Dim tasks = ns.GetFolderFromID("Tasks").Items
+        Assert.True(GlobalModule.gf_TaskMatchesCriteria(tasks(1), "[Status]='In Progress'"))
+        Assert.True(GlobalModule.gf_TaskMatchesCriteria(tasks(0), "[Status]='All'"))
+        Assert.False(GlobalModule.gf_TaskMatchesCriteria(tasks(0), "[Priority]='High'"))
+        Assert.False(GlobalModule.gf_TaskMatchesCriteria(tasks(0), "[% Complete]='50'"))
+        Assert.False(GlobalModule.gf_TaskMatchesCriteria(tasks(0), "[DueDate]>='1/1/2026'"))
+    End Sub
+
+End Class
