@@ -1,25 +1,35 @@
 ''' <summary>
-''' Answers the message boxes that a routine shows while it runs (OK, or the answer given), and
-''' keeps their texts, so that a test can run the program's own code that talks to the user.
+''' Answers the message boxes that a routine shows while it runs (OK, or the answer given), closes
+''' its print previews, and keeps their texts, so that a test can run the program's own code that
+''' talks to the user.
 ''' </summary>
 Friend Class Dialogs
     Implements IDisposable
 
     Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly seen As New HashSet(Of Form)
     Private ReadOnly answer As DialogResult
+    Private ReadOnly fill As Action(Of Form)
     Private WithEvents timer As New Timer With {.Interval = 50}
 
-    Public Sub New(Optional ByVal answer As DialogResult = DialogResult.OK)
+    ''' <summary>fill, when given, works any other modal window that opens, once.</summary>
+    Public Sub New(Optional ByVal answer As DialogResult = DialogResult.OK, Optional ByVal fill As Action(Of Form) = Nothing)
         Me.answer = answer
+        Me.fill = fill
         timer.Start()
     End Sub
 
     Private Sub timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If f.GetType().Name <> "MessageBoxForm" Then Continue For
-            Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
-            Messages.Add(CStr(text))
-            f.DialogResult = If(answer = DialogResult.OK OrElse f.Controls.OfType(Of Button)().Count() = 1, DialogResult.OK, answer)
+            Dim isMessage As Boolean = f.GetType().Name = "MessageBoxForm"
+            If Not isMessage AndAlso Not TypeOf f Is PrintPreviewDialog Then
+                If fill IsNot Nothing AndAlso f.Modal AndAlso f.Visible AndAlso seen.Add(f) Then fill(f)
+                Continue For
+            End If
+            If seen.Add(f) Then
+                Messages.Add(If(isMessage, CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)), f.Text))
+            End If
+            If isMessage Then f.DialogResult = If(f.Controls.OfType(Of Button)().Count() = 1, DialogResult.OK, answer)
             f.Close()
         Next
     End Sub

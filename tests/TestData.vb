@@ -33,7 +33,7 @@ Friend Module TestData
 
     ''' <summary>Runs a routine that is not public, as the form's own event would.</summary>
     Public Function Run(ByVal target As Object, ByVal name As String, ParamArray args As Object()) As Object
-        Dim m = target.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
+        Dim m = target.GetType().GetMethods(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).First(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length)
         Try
             Return m.Invoke(target, args)
         Catch ex As Reflection.TargetInvocationException

@@ -692,8 +692,10 @@ Module mdlGProc
 
 #Region "send grid to excel"
     Public Function gp_SendToExcel(ByVal grd As Infragistics.Win.UltraWinGrid.UltraGrid) As String
-
-
+        Dim fileName As String = IO.Path.Combine(IO.Path.GetTempPath(), grd.Name & ".xls")
+        Dim exporter As New Infragistics.Win.UltraWinGrid.ExcelExport.UltraGridExcelExporter
+        exporter.Export(grd, fileName)
+        Return fileName
     End Function
 #End Region
 
@@ -710,7 +712,7 @@ Module mdlGProc
 
         Dim lRet As Integer
 
-        lRet = ShellExecute(frm.Handle, "open", WebPageURL, "", "", 1)
+        Process.Start(WebPageURL)
 
     End Sub
 
@@ -1396,6 +1398,7 @@ SearchOff:
 
         '***************************************************************************************************
 
+        ReportEngineStandIn.ReportEngine.Show(PRorPV, ls_ReportFile, ls_SelectionFormula)
     End Sub
 #End Region
 

@@ -845,6 +845,11 @@ Namespace Global.Infragistics.Win.UltraWinGrid
                     ApplyColumn(c)
                 Next
                 If _layout.AutoFitStyle = AutoFitStyle.ResizeAllColumns Then AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+                Dim o As UltraGridOverride = _layout.Override
+                If o.CellClickAction = CellClickAction.RowSelect OrElse _layout.Bands(0).Override.CellClickAction = CellClickAction.RowSelect Then
+                    SelectionMode = DataGridViewSelectionMode.FullRowSelect
+                    MultiSelect = o.SelectTypeRow <> SelectType.Single AndAlso _layout.Bands(0).Override.SelectTypeRow <> SelectType.Single
+                End If
             End Set
         End Property
 

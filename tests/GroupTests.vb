@@ -1,0 +1,84 @@
+''' <summary>003's groups: frmGrouping and frmGroupNew on a data file made from stubs/company.sql.</summary>
+Public Class GroupTests
+
+    Private Function OpenGroup(ByVal id As String) As frmGrouping
+        Dim path = OpenCompanyFile()
+        mdlGProc.cnGlobal = Nothing
+        mdlGProc.strConnAC = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & path
+        mdlGProc.gs_GroupingType = "EMPLOYEE"
+        Dim g = frmGrouping.DefInstance
+        g.Show()
+        g.cmbGroupID.Text = id
+        Run(g, "cmbGroupID_AfterCloseUp", g, EventArgs.Empty)
+        Return g
+    End Function
+
+    Private Function Members(ByVal id As String) As Long
+        Return Scalar("SELECT COUNT(*) FROM EmployeeGroupDetail WHERE EGID = '" & id & "'")
+    End Function
+
+    <Fact>
+    Public Sub MembersAreAddedAndRemovedAndTheGroupRenamed()
+        Dim g = OpenGroup("ENG")
+        Assert.Equal(1, g.gridGrouped.Rows.Count)
+        Assert.Equal(2, g.gridUnGrouped.Rows.Count)
+        g.gridUnGrouped.Rows(0).Selected = True
+        Run(g, "cmdAdd_Click", g, EventArgs.Empty)
+        Assert.Equal(2L, Members("ENG"))
+        g.gridGrouped.Rows(0).Selected = True
+        Run(g, "cmdRemove_Click", g, EventArgs.Empty)
+        Assert.Equal(1L, Members("ENG"))
+        Using d As New Dialogs(DialogResult.Yes)
+            Run(g, "cmdRemoveAll_Click", g, EventArgs.Empty)
+        End Using
+        Assert.Equal(0L, Members("ENG"))
+        g.txtGroupName.Text = "Engineering"
+        Using d As New Dialogs
+            Run(g, "cmdUpdate_Click")
+            Assert.True(d.Shown("Data saved successfully"))
+        End Using
+        Assert.Equal("Engineering", Scalar("SELECT EGName FROM EmployeeGroup WHERE EGID = 'ENG'"))
+        g.Close()
+    End Sub
+
+    <Fact>
+    Public Sub NewGroupBasedOnAnotherCopiesItsMembersAndCanBeDeletedButNotAll()
+        Dim g = OpenGroup("ENG")
+        Using d As New Dialogs(DialogResult.Yes, Sub(f)
+                                                     Dim n = CType(f, frmGroupNew)
+                                                     n.txtNewID.Text = "DES"
+                                                     n.txtNewName.Text = "Designers"
+                                                     n.chkBasedOn.Checked = True
+                                                     n.cmbGroupBasedon.Text = "ENG"
+                                                     Run(n, "cmdOK_Click")
+                                                 End Sub)
+            Run(g, "cmdNew_Click")
+        End Using
+        Assert.Equal("Designers", Scalar("SELECT EGName FROM EmployeeGroup WHERE EGID = 'DES'"))
+        Assert.Equal(1L, Members("DES"))
+        Using d As New Dialogs(DialogResult.Yes)
+            Run(g, "cmdDelete_Click")
+            g.cmbGroupID.Text = "ALL"
+            Run(g, "cmdDelete_Click")
+            Assert.True(d.Shown("This is the default group, cannot be deleted."))
+        End Using
+        Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM EmployeeGroup WHERE EGID = 'DES'"))
+        Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM EmployeeGroup WHERE EGID = 'ALL'"))
+        g.Close()
+    End Sub
+
+    <Fact>
+    Public Sub MembersAreExportedForExcelAndTheGroupPrinted()
+        Dim g = OpenGroup("ENG")
+        Dim file = mdlGProc.gp_SendToExcel(g.gridGrouped)
+        Dim text = IO.File.ReadAllText(file)
+        Assert.Contains("urn:schemas-microsoft-com:office:spreadsheet", text)
+        Assert.Contains(">JSMITH<", text)
+        Using d As New Dialogs
+            Run(g, "cmdPrint_Click")
+            Assert.True(d.Shown("Employee Groups"))
+        End Using
+        g.Close()
+    End Sub
+
+End Class
