@@ -229,7 +229,6 @@ Public Class frmMain
                 gp_GetUpdates(True)
             Case "Users"
                 Dim console As New frmUserManagment
-                console.gs_Main = Me
                 console.DisplayDialog(gs_ConnectString, "09", gs_Provider, "AS", gsHelpFilePath)
         End Select
     End Sub
