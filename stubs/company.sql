@@ -22,7 +22,7 @@ CREATE TABLE Activity (ActivityID VARCHAR(25) PRIMARY KEY, ActivityDescription V
   ActivityBillable BIT DEFAULT -1, isInActive BIT DEFAULT 0, AC_BillRate DOUBLE, AC_CostRate DOUBLE, OTBR DOUBLE, LastUpdated DATETIME);
 CREATE TABLE ProjectControl (ProjectID VARCHAR(25), ControlID VARCHAR(25), ControlType INT);
 CREATE TABLE EmployeeControl (EmployeeID VARCHAR(15), ControlID VARCHAR(25), ControlType INT);
-CREATE TABLE EmployeeProjectData (LineID GUID, ID VARCHAR(25), EmployeeID VARCHAR(15), ProjectID VARCHAR(25), Units DOUBLE,
+CREATE TABLE EmployeeProjectData (LineID GUID PRIMARY KEY, ID VARCHAR(25), EmployeeID VARCHAR(15), ProjectID VARCHAR(25), Units DOUBLE,
   IsExpense BIT DEFAULT 0, LastUpdated DATETIME);
 CREATE TABLE TimeEntry (TEID VARCHAR(40) PRIMARY KEY, EmployeeID VARCHAR(15), ProjectID VARCHAR(25), ProjectName VARCHAR(100),
   ActivityID VARCHAR(25), TEHours DOUBLE, ahours DOUBLE, TEDescription VARCHAR(255), TEDate DATETIME, TEBill BIT,
