@@ -60,22 +60,21 @@ Partial Module GlobalModule
         cmd.ExecuteNonQuery()
     End Sub
 
-    ''' <summary>Stores the appointments that start between ld_StaticStartDate and ld_staticEndDate.</summary>
-    Public Function gp_LoadOutlookAppointmentRecords(ByVal entryID As String) As Boolean
+    ''' <summary>
+    ''' Stores the items of the folder (the EntryID's, or the one the user picks) in the table: the row
+    ''' that values gives for each item, or none where it gives Nothing. False on failure or cancel.
+    ''' </summary>
+    Private Function gf_StoreOutlookFolder(ByVal entryID As String, ByRef folder As Outlook.MAPIFolder, ByVal table As String, ByVal columns As String(), ByVal values As Func(Of Outlook.OutlookItem, Object())) As Boolean
         Try
-            oAppointmentsFolder = gf_GetOutlookFolder(entryID)
-            If oAppointmentsFolder Is Nothing Then Return False
+            folder = gf_GetOutlookFolder(entryID)
+            If folder Is Nothing Then Return False
             Using conn As New OleDbConnection(AssistantDBConnString)
                 conn.Open()
-                For Each item As Outlook.AppointmentItem In oAppointmentsFolder.Items
-                    If item.Start < ld_StaticStartDate.Date OrElse item.Start >= ld_staticEndDate.Date.AddDays(1) Then Continue For
-                    Dim sent As Outlook.UserProperty = item.UserProperties.Item("ISInBQ")
-                    gp_StoreOutlookItem(conn, "Appointments", item.EntryID, _
-                        New String() {"Subject", "Location", "StartDate", "EndDate", "AllDayEvent", "Description", "IsInBQ"}, _
-                        New Object() {item.Subject, item.Location, item.Start, item.End, item.AllDayEvent, item.Body, sent IsNot Nothing AndAlso CBool(sent.Value)})
+                For Each item As Outlook.OutlookItem In folder.Items
+                    Dim row As Object() = values(item)
+                    If row IsNot Nothing Then gp_StoreOutlookItem(conn, table, item.EntryID, columns, row)
                 Next
             End Using
-            IsLoaded_Appointment = True
             Return True
         Catch ex As Exception
             gp_ExceptionHandler(ex, False, "VelroVio Assistant 2009", False)
@@ -83,24 +82,29 @@ Partial Module GlobalModule
         End Try
     End Function
 
+    ''' <summary>Stores the appointments that start between ld_StaticStartDate and ld_staticEndDate.</summary>
+    Public Function gp_LoadOutlookAppointmentRecords(ByVal entryID As String) As Boolean
+        Dim stored As Boolean = gf_StoreOutlookFolder(entryID, oAppointmentsFolder, "Appointments", _
+            New String() {"Subject", "Location", "StartDate", "EndDate", "AllDayEvent", "Description", "IsInBQ"}, _
+            Function(i)
+                Dim item As Outlook.AppointmentItem = CType(i, Outlook.AppointmentItem)
+                If item.Start < ld_StaticStartDate.Date OrElse item.Start >= ld_staticEndDate.Date.AddDays(1) Then Return Nothing
+                Dim sent As Outlook.UserProperty = item.UserProperties.Item("ISInBQ")
+                Return New Object() {item.Subject, item.Location, item.Start, item.End, item.AllDayEvent, item.Body, sent IsNot Nothing AndAlso CBool(sent.Value)}
+            End Function)
+        If stored Then IsLoaded_Appointment = True
+        Return stored
+    End Function
+
     Public Function gp_LoadOutlookContactsRecords(ByVal entryID As String) As Boolean
-        Try
-            oContactsFolder = gf_GetOutlookFolder(entryID)
-            If oContactsFolder Is Nothing Then Return False
-            Using conn As New OleDbConnection(AssistantDBConnString)
-                conn.Open()
-                For Each item As Outlook.ContactItem In oContactsFolder.Items
-                    gp_StoreOutlookItem(conn, "Contacts", item.EntryID, _
-                        New String() {"FullName", "CompanyName", "Email", "BusinessPhone"}, _
-                        New Object() {item.FullName, item.CompanyName, item.Email1Address, item.BusinessTelephoneNumber})
-                Next
-            End Using
-            IsLoaded_Contacts = True
-            Return True
-        Catch ex As Exception
-            gp_ExceptionHandler(ex, False, "VelroVio Assistant 2009", False)
-            Return False
-        End Try
+        Dim stored As Boolean = gf_StoreOutlookFolder(entryID, oContactsFolder, "Contacts", _
+            New String() {"FullName", "CompanyName", "Email", "BusinessPhone"}, _
+            Function(i)
+                Dim item As Outlook.ContactItem = CType(i, Outlook.ContactItem)
+                Return New Object() {item.FullName, item.CompanyName, item.Email1Address, item.BusinessTelephoneNumber}
+            End Function)
+        If stored Then IsLoaded_Contacts = True
+        Return stored
     End Function
 
     ''' <summary>True when the task fits gs_Taskcriteria, e.g. [Status]='Completed' or [DueDate]>='1/2/2009'.</summary>
@@ -122,24 +126,15 @@ Partial Module GlobalModule
     End Function
 
     Public Function gp_LoadOutlookTaskRecords(ByVal entryID As String) As Boolean
-        Try
-            oTasksFolder = gf_GetOutlookFolder(entryID)
-            If oTasksFolder Is Nothing Then Return False
-            Using conn As New OleDbConnection(AssistantDBConnString)
-                conn.Open()
-                For Each item As Outlook.TaskItem In oTasksFolder.Items
-                    If Not gf_TaskMatchesCriteria(item, gs_Taskcriteria) Then Continue For
-                    gp_StoreOutlookItem(conn, "Tasks", item.EntryID, _
-                        New String() {"Subject", "Status", "Priority", "PercentComplete", "DueDate", "Description"}, _
-                        New Object() {item.Subject, item.Status, item.Priority, item.PercentComplete, item.DueDate, item.Body})
-                Next
-            End Using
-            IsLoaded_Task = True
-            Return True
-        Catch ex As Exception
-            gp_ExceptionHandler(ex, False, "VelroVio Assistant 2009", False)
-            Return False
-        End Try
+        Dim stored As Boolean = gf_StoreOutlookFolder(entryID, oTasksFolder, "Tasks", _
+            New String() {"Subject", "Status", "Priority", "PercentComplete", "DueDate", "Description"}, _
+            Function(i)
+                Dim item As Outlook.TaskItem = CType(i, Outlook.TaskItem)
+                If Not gf_TaskMatchesCriteria(item, gs_Taskcriteria) Then Return Nothing
+                Return New Object() {item.Subject, item.Status, item.Priority, item.PercentComplete, item.DueDate, item.Body}
+            End Function)
+        If stored Then IsLoaded_Task = True
+        Return stored
     End Function
 
 End Module

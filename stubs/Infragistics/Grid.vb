@@ -599,8 +599,8 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Public Function GetSibling(ByVal relation As SiblingRow) As UltraGridRow
             Dim rows As New RowsCollection(Band)
             Select Case relation
-                Case SiblingRow.First : Return If(rows.Count > 0, rows(0), Nothing)
-                Case SiblingRow.Last : Return If(rows.Count > 0, rows(rows.Count - 1), Nothing)
+                Case SiblingRow.First : Return rows.Edge(ChildRow.First)
+                Case SiblingRow.Last : Return rows.Edge(ChildRow.Last)
                 Case SiblingRow.Next : Return If(Index + 1 < rows.Count, rows(Index + 1), Nothing)
                 Case Else : Return If(Index > 0, rows(Index - 1), Nothing)
             End Select
@@ -655,6 +655,11 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         End Property
         Public Function GetRowEnumerator(ByVal rowType As GridRowType, ByVal band1 As UltraGridBand, ByVal band2 As UltraGridBand) As IEnumerable
             Return All
+        End Function
+        ''' <summary>The first or last row, or Nothing when there are none.</summary>
+        Friend Function Edge(ByVal which As ChildRow) As UltraGridRow
+            If Count = 0 Then Return Nothing
+            Return If(which = ChildRow.First, Item(0), Item(Count - 1))
         End Function
         Public Function GetRowAtVisibleIndex(ByVal index As Integer) As UltraGridRow
             Return Item(index)
@@ -969,9 +974,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         End Property
 
         Public Function GetRow(ByVal which As ChildRow) As UltraGridRow
-            Dim r As RowsCollection = Rows
-            If r.Count = 0 Then Return Nothing
-            Return If(which = ChildRow.First, r(0), r(r.Count - 1))
+            Return Rows.Edge(which)
         End Function
 
         Public Sub BeginUpdate()
@@ -1310,9 +1313,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         End Sub
 
         Public Function GetRow(ByVal which As ChildRow) As UltraGridRow
-            Dim r As RowsCollection = Rows
-            If r.Count = 0 Then Return Nothing
-            Return If(which = ChildRow.First, r(0), r(r.Count - 1))
+            Return Rows.Edge(which)
         End Function
 
         Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
