@@ -11,8 +11,11 @@ Public Class LicenceTests
         Dim key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(BQTimeLock100Net.BQTimeLock.RegistryPath)
         key.SetValue(product & "E_FirstRun", Today.AddDays(-46).ToString("yyyy-MM-dd"))
         key.Close()
-        Dim code = gf_CheckTimeLock("Example Engineering Ltd", product, "Test", "2009V100")
-        Assert.True(code > 0 AndAlso code <> 999 AndAlso code <> 1000)
+        Using d As New Dialogs
+            Dim code = gf_CheckTimeLock("Example Engineering Ltd", product, "Test", "2009V100")
+            Assert.True(code > 0 AndAlso code <> 999 AndAlso code <> 1000)
+            Assert.True(d.Shown("The evaluation period of Test has ended."))
+        End Using
     End Sub
 
     <Fact>

@@ -73,4 +73,36 @@ Public Class LogOnTests
         gDeclartion.frm_MainApp = Nothing
     End Sub
 
+    <Fact>
+    Public Sub LogOnAgainIsRefusedWithoutAWebUsersRowOrASeatAndTheUserStays()
+        OpenCompanyFile()
+        TimeLockRegLic.gs_ProdCode = "AS09E"
+        TimeLockRegLic.gvi_NumOfPaidUsers = 2
+        gDeclartion.gs_UserID = "SUPERVISOR"
+        GlobalModule.gf_UserLog("SUPERVISOR", "LOGON")
+        gDeclartion.frm_MainApp = New frmMain With {.Applogin = True}
+        For Each attempt As String() In {New String() {"MJONES", "mjones", "not marked as  VelroVio Assistant user"}, New String() {"JSMITH", "john", "Number of purchased licenses = 2"}}
+            If attempt(0) = "JSMITH" Then
+                Scalar("INSERT INTO BQUsers (UserID, EmployeeID, Misc1, Misc2) VALUES ('u1', 'MJONES', 'AS09E', 'PC1'), ('u2', 'JSMITH', 'AS09E', 'PC2')")
+            End If
+            gDeclartion.frm_PassApp = New frmPassword
+            gDeclartion.frm_PassApp.txtid.Text = attempt(0)
+            gDeclartion.frm_PassApp.txtpw.Text = attempt(1)
+            Using d As New Dialogs
+                Run(gDeclartion.frm_PassApp, "cmdok_Click", gDeclartion.frm_PassApp, EventArgs.Empty)
+                Assert.True(d.Shown(attempt(2)))
+            End Using
+            Assert.Equal("SUPERVISOR", gDeclartion.gs_UserID)
+            Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM BQUsers WHERE EmployeeID = 'SUPERVISOR'"))
+        Next
+        Scalar("DELETE FROM BQUsers WHERE Misc2 LIKE 'PC%'")
+        gDeclartion.frm_PassApp = New frmPassword
+        gDeclartion.frm_PassApp.txtid.Text = "JSMITH"
+        gDeclartion.frm_PassApp.txtpw.Text = "john"
+        Run(gDeclartion.frm_PassApp, "cmdok_Click", gDeclartion.frm_PassApp, EventArgs.Empty)
+        Assert.Equal("JSMITH", gDeclartion.gs_UserID)
+        Assert.Equal("JSMITH", Scalar("SELECT EmployeeID FROM BQUsers"))
+        gDeclartion.frm_MainApp = Nothing
+    End Sub
+
 End Class

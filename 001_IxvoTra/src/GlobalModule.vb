@@ -65,6 +65,7 @@ Partial Module GlobalModule
         If gi_askforDatafile = 0 Then
             gp_GetCompanyInfo()
             objSplash.pbar.Value = 20
+            gl_NumofEmp = Val(gf_ExecuteQueryScalar("SELECT COUNT(*) FROM Employee"))
             If gf_CheckLicensing(gs_CoName, "AS09", "VelroVio Assistant", "2009V100", gf_StoredLicenseKey("AS09"), "") = 0 Then
                 If gl_NumofEmp > gvi_NumOfPaidUsers Then
                     gi_ForceLogin = -1
@@ -296,7 +297,7 @@ Partial Module GlobalModule
                 adoCommand1.Dispose()
                 If iNumberOfRec > 0 Then
                     rsRowsFound = iNumberOfRec
-                    If rsRowsFound > gvi_NumOfPaidUsers Then
+                    If rsRowsFound >= gvi_NumOfPaidUsers Then
                         msg = " Number of purchased licenses = " & gvi_NumOfPaidUsers & vbLf
                         msg = msg & " Number of users currently logged = " & rsRowsFound & vbLf
                         msg = msg & " If you like to purchase additional licenses, please call " & vbLf

@@ -103,7 +103,6 @@ Public Class frmMain
         rbsql.Checked = (gs_DataProvider = "SQL")
         txtDataPath.Text = gs_DBDir
         cmbDatabase.Text = gs_InitialCatalog
-        gl_NumofEmp = Val(gf_ExecuteQueryScalar("SELECT COUNT(*) FROM Employee"))
         If gs_UserID = "" Then gs_UserID = "SUPERVISOR"
         lblUser.Text = "User: " & gs_UserID & "   Company: " & gs_CoName
         gp_fillSecurityArrays()
@@ -131,16 +130,43 @@ Public Class frmMain
         Next
     End Sub
 
-    ''' <summary>After a log-on from this window: the new user, the log-on row and the user's rights.</summary>
-    Public Sub verifyUser(ByVal action As String)
-        If frm_PassApp Is Nothing Then Return
-        If gs_UserID <> "" Then gf_UserLog(gs_UserID, "LOGOFF")
-        gs_UserID = frm_PassApp.txtid.Text.Trim.ToUpper
+    ''' <summary>
+    ''' After a log-on from this window the user is checked as at start: an ID other than SUPERVISOR
+    ''' needs its WebUsers row for the product, and the user log must grant a seat. Refused, the
+    ''' user logged on before stays, with this computer's BQUsers row.
+    ''' </summary>
+    Public Function verifyUser(ByVal action As String) As Boolean
+        If frm_PassApp Is Nothing Then Return False
+        Dim newID As String = frm_PassApp.txtid.Text.Trim.ToUpper
+        If newID <> "SUPERVISOR" Then
+            Dim cmd As New OleDbCommand("SELECT COUNT(*) FROM WebUsers WHERE EmployeeID = ? AND Misc1 = ?", cnGlobal)
+            cmd.Parameters.AddWithValue("@EmployeeID", newID)
+            cmd.Parameters.AddWithValue("@Misc1", gs_ProdCode)
+            If CInt(cmd.ExecuteScalar()) = 0 Then
+                MessageBox.Show(gs_Employee_CusLabels(0) & " not marked as  VelroVio Assistant user. Login denied.", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Return False
+            End If
+        End If
+        Dim held As New DataTable
+        Dim da As New OleDbDataAdapter("SELECT * FROM BQUsers WHERE EmployeeID = ? AND Misc1 = ? AND Misc2 = ?", cnGlobal)
+        da.SelectCommand.Parameters.AddWithValue("@EmployeeID", gs_UserID.ToUpper)
+        da.SelectCommand.Parameters.AddWithValue("@Misc1", gs_ProdCode & "")
+        da.SelectCommand.Parameters.AddWithValue("@Misc2", gf_CleanString(SYSGetComputerName()))
+        da.Fill(held)
+        If gf_UserLog(newID, "LOGON") = 0 Then
+            For Each row As DataRow In held.Rows
+                row.SetAdded()
+            Next
+            Dim builder As New OleDbCommandBuilder(da)
+            da.Update(held)
+            Return False
+        End If
+        gs_UserID = newID
         gs_loggedUser = gs_UserID
-        gf_UserLog(gs_UserID, "LOGON")
         gp_fillSecurityArrays()
         lblUser.Text = "User: " & gs_UserID & "   Company: " & gs_CoName
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>Every active employee.</summary>
     Public Sub FillCombos()

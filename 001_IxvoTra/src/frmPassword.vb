@@ -88,7 +88,7 @@ Dim ff As frmMain
                     Exit Sub
                 End If
 
-                gDeclartion.frm_MainApp.verifyUser("Login")
+                If Not gDeclartion.frm_MainApp.verifyUser("Login") Then Exit Sub
                 gDeclartion.frm_MainApp.Applogin = False
                 If chkremember.CheckState = CheckState.Checked Then
                     DeclareRegistry.gp_WritetoReg("software\BRINOMEX\AS100", "UserID", txtid.Text)

@@ -22,7 +22,8 @@ Namespace Global.BQTimeLock100Net
 
         ''' <summary>
         ''' Returns 0 when the product is registered, EvalFirstRun or EvalRunning while the
-        ''' evaluation lasts (evalDays from the first run), and EvalExpired after that.
+        ''' evaluation lasts (evalDays from the first run), and EvalExpired after that, when the user
+        ''' is told that the evaluation of prodName has ended.
         ''' </summary>
         Public Function CheckTimeLock(ByVal coName As String, ByVal prodCode As String, ByVal appendChars As String, ByVal prodName As String, ByVal helpFile As String, ByVal evalDays As Integer, ByVal offsetDays As Integer, ByVal helpID As String, ByVal regKey As String) As Integer
             Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(RegistryPath)
@@ -39,6 +40,7 @@ Namespace Global.BQTimeLock100Net
                 End If
                 Dim started As Date = Date.ParseExact(firstRun, "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
                 If Today < started.AddDays(evalDays) AndAlso Today >= started Then Return EvalRunning
+                MessageBox.Show("The evaluation period of " & prodName & " has ended.", prodName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return EvalExpired
             Finally
                 key.Close()
