@@ -63,4 +63,36 @@ Public Class SyncTests
         Assert.False(GlobalModule.gf_TaskMatchesCriteria(tasks(0), "[DueDate]>='1/1/2026'"))
     End Sub
 
+    <Fact>
+    Public Sub RememberedSettingsAndThePickedFolderServeTheSyncAfterARestart()
+        NewStore()
+        DeclareRegistry.gp_WritetoReg("Software\BRINOMEX\AS100\Sync", "AppFEID", "")
+        Dim picks As Integer = 0
+        Dim first As New frmSyncPrompt
+        first.Show()
+        first.ChkAppointments.Checked = True
+        first.CHKCONTACTS.Checked = False
+        first.chkTasks.Checked = False
+        first.chk_remSyncSettings.Checked = True
+        first.chkOutlookFolder.Checked = True
+        first.dtp_startDate.Value = #12/15/2026#
+        first.dtp_EndDate.Value = #12/16/2026#
+        Using d As New Dialogs(fill:=Sub(f)
+                                         picks += 1
+                                         f.AcceptButton.PerformClick()
+                                     End Sub)
+            Run(first, "SyncButton_Click", first, EventArgs.Empty)
+        End Using
+        Dim second As New frmSyncPrompt
+        second.Show()
+        Assert.True(second.ChkAppointments.Checked)
+        Assert.Equal(#12/15/2026#, second.dtp_startDate.Value)
+        Assert.Equal(#12/16/2026#, second.dtp_EndDate.Value)
+        Using d As New Dialogs(fill:=Sub(f) picks += 1)
+            Run(second, "SyncButton_Click", second, EventArgs.Empty)
+        End Using
+        Assert.Equal(1, picks)
+        Assert.Equal(2, Count("Appointments"))
+    End Sub
+
 End Class

@@ -62,12 +62,14 @@ Partial Module GlobalModule
 
     ''' <summary>
     ''' Stores the items of the folder (the EntryID's, or the one the user picks) in the table: the row
-    ''' that values gives for each item, or none where it gives Nothing. False on failure or cancel.
+    ''' that values gives for each item, or none where it gives Nothing; entryID becomes the folder's
+    ''' EntryID. False on failure or cancel.
     ''' </summary>
-    Private Function gf_StoreOutlookFolder(ByVal entryID As String, ByRef folder As Outlook.MAPIFolder, ByVal table As String, ByVal columns As String(), ByVal values As Func(Of Outlook.OutlookItem, Object())) As Boolean
+    Private Function gf_StoreOutlookFolder(ByRef entryID As String, ByRef folder As Outlook.MAPIFolder, ByVal table As String, ByVal columns As String(), ByVal values As Func(Of Outlook.OutlookItem, Object())) As Boolean
         Try
             folder = gf_GetOutlookFolder(entryID)
             If folder Is Nothing Then Return False
+            entryID = folder.EntryID
             Using conn As New OleDbConnection(AssistantDBConnString)
                 conn.Open()
                 For Each item As Outlook.OutlookItem In folder.Items
@@ -83,7 +85,7 @@ Partial Module GlobalModule
     End Function
 
     ''' <summary>Stores the appointments that start between ld_StaticStartDate and ld_staticEndDate.</summary>
-    Public Function gp_LoadOutlookAppointmentRecords(ByVal entryID As String) As Boolean
+    Public Function gp_LoadOutlookAppointmentRecords(ByRef entryID As String) As Boolean
         Dim stored As Boolean = gf_StoreOutlookFolder(entryID, oAppointmentsFolder, "Appointments", _
             New String() {"Subject", "Location", "StartDate", "EndDate", "AllDayEvent", "Description", "IsInBQ"}, _
             Function(i)
@@ -96,7 +98,7 @@ Partial Module GlobalModule
         Return stored
     End Function
 
-    Public Function gp_LoadOutlookContactsRecords(ByVal entryID As String) As Boolean
+    Public Function gp_LoadOutlookContactsRecords(ByRef entryID As String) As Boolean
         Dim stored As Boolean = gf_StoreOutlookFolder(entryID, oContactsFolder, "Contacts", _
             New String() {"FullName", "CompanyName", "Email", "BusinessPhone"}, _
             Function(i)
@@ -125,7 +127,7 @@ Partial Module GlobalModule
         Return True
     End Function
 
-    Public Function gp_LoadOutlookTaskRecords(ByVal entryID As String) As Boolean
+    Public Function gp_LoadOutlookTaskRecords(ByRef entryID As String) As Boolean
         Dim stored As Boolean = gf_StoreOutlookFolder(entryID, oTasksFolder, "Tasks", _
             New String() {"Subject", "Status", "Priority", "PercentComplete", "DueDate", "Description"}, _
             Function(i)

@@ -313,8 +313,9 @@ Partial Module GlobalModule
                     If Not MessageOnly Then
                         If UpdatePresente = True Then
                             Dim BytesWritten As Long
+                            Err.Clear()
                             File.Copy(gs_AutoUpdateFolder & "\AssistantUpdate.exe", Application.StartupPath & "\AssistantUpdate.exe", True)    'copy to Program Files from the update folder
-                            BytesWritten = 1
+                            BytesWritten = (Err.Number = 0)
                             If BytesWritten Then
                                 gf_SaveRegSetting("AS100", "GENERAL", "RunUpdate", "1")
                                 MessageBox.Show("Download from Network completed successfully!", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -105,6 +105,7 @@ Partial Module GlobalModule
             If gf_GetfromReg("software\BRINOMEX\AS100", "FirstLoad") = "1" Then
                 objSyncFrm = New frmSyncPrompt()
                 objSyncFrm.ShowDialog()
+                gp_WritetoReg("software\BRINOMEX\AS100", "FirstLoad", "0")
             ElseIf gf_GetfromReg("software\BRINOMEX\AS100", "ChkSync") = 1 Then
                 objSyncFrm = New frmSyncPrompt()
                 objSyncFrm.ShowDialog()

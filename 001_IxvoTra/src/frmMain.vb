@@ -252,7 +252,7 @@ Public Class frmMain
                 Else
                     gs_AutoUpdateFolder = ""
                 End If
-                gp_GetUpdates(True)
+                gp_GetUpdates()
             Case "Users"
                 Dim console As New frmUserManagment
                 console.DisplayDialog(gs_ConnectString, "09", gs_Provider, "AS", gsHelpFilePath)

@@ -134,7 +134,7 @@ Partial Class frmSyncPrompt
         '
         'dtp_EndDate
         '
-        Me.dtp_EndDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dtp_EndDate.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.dtp_EndDate.Location = New System.Drawing.Point(270, 47)
         Me.dtp_EndDate.Name = "dtp_EndDate"
         Me.dtp_EndDate.Size = New System.Drawing.Size(184, 20)
@@ -164,7 +164,7 @@ Partial Class frmSyncPrompt
         '
         'dtp_duedate
         '
-        Me.dtp_duedate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dtp_duedate.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.dtp_duedate.Location = New System.Drawing.Point(284, 36)
         Me.dtp_duedate.Name = "dtp_duedate"
         Me.dtp_duedate.Size = New System.Drawing.Size(110, 20)
@@ -318,7 +318,7 @@ Partial Class frmSyncPrompt
         '
         'dtp_startDate
         '
-        Me.dtp_startDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dtp_startDate.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.dtp_startDate.Location = New System.Drawing.Point(60, 47)
         Me.dtp_startDate.Name = "dtp_startDate"
         Me.dtp_startDate.Size = New System.Drawing.Size(184, 20)

@@ -137,8 +137,7 @@ Public Class frmSyncPrompt
             If ChkAppointments.CheckState = 1 Then
                 Me.Refresh()
                 If chkOutlookFolder.CheckState = 1 Then
-                    ' The entry IDs are filled only in Load when settings are remembered.
-                    ' Otherwise they stay empty even with this option on.
+                    ' An empty entry ID lets the user pick the folder; the loader hands its ID back.
                     If gp_LoadOutlookAppointmentRecords(_appointmentFolderEntryID) = False Then
                         SyncButton.Enabled = True
                         Exit Sub
@@ -591,7 +590,7 @@ Public Class frmSyncPrompt
         Me.Text = "VelroVio Assistant 2009" & " [ " & Me.Text & " ]"
         chk_Syncsettings.CheckState = gf_GetfromReg("software\BRINOMEX\AS100", "ChkSync")
         chkTasks.CheckState = gf_GetfromReg("software\BRINOMEX\AS100", "ChkSynctsk")
-        ChkAppointments.CheckState = gf_GetfromReg("software\BRINOMEX\AS100", "ChkSyncapp")
+        ChkAppointments.CheckState = gf_GetfromReg("software\BRINOMEX\AS100", "ChkSyncApp")
 
         chk_remSyncSettings.CheckState = gf_GetfromReg("software\BRINOMEX\AS100", "RemSyncSettings")
         CHKCONTACTS.CheckState = gf_GetfromReg("software\BRINOMEX\AS100", "ChkSyncContact")

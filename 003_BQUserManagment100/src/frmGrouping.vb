@@ -115,7 +115,7 @@ Public Class frmGrouping
             Me.SetBounds(CInt(gf_GetRegSetting("BQ100", Me.Name, "Left", "0")), _
                          CInt(gf_GetRegSetting("BQ100", Me.Name, "Top", "0")), _
                          CInt(gf_GetRegSetting("BQ100", Me.Name, "Width", "654")), _
-                         CInt(gf_GetRegSetting("BQ100", Me.Name, "height", "550")))
+                         CInt(gf_GetRegSetting("BQ100", Me.Name, "Height", "550")))
             System.Windows.Forms.Application.DoEvents()
         Else
             Me.WindowState = Windows.Forms.FormWindowState.Maximized

@@ -712,7 +712,11 @@ Module mdlGProc
 
         Dim lRet As Integer
 
-        Process.Start(WebPageURL)
+        Try
+            Process.Start(WebPageURL)
+        Catch ex As Exception
+            ' No program opens the file: ShellExecute answered an error code here.
+        End Try
 
     End Sub
 
