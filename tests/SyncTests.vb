@@ -4,21 +4,12 @@ Imports IxvoTra
 Public Class SyncTests
 
     Private Sub NewStore()
-        Dim store = IO.Path.Combine(IO.Path.GetTempPath(), "outlook-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(store)
-        IO.File.WriteAllText(IO.Path.Combine(store, "Calendar.txt"),
-            "EntryID: A1" & vbLf & "Subject: Design review" & vbLf & "Start: 2026-12-15 09:00" & vbLf & "End: 2026-12-15 10:30" & vbLf & vbLf &
+        NewOutlookStore("EntryID: A1" & vbLf & "Subject: Design review" & vbLf & "Start: 2026-12-15 09:00" & vbLf & "End: 2026-12-15 10:30" & vbLf & vbLf &
             "EntryID: A2" & vbLf & "Subject: Client call" & vbLf & "Start: 2026-12-16 14:00" & vbLf & "End: 2026-12-16 15:00" & vbLf & "ISInBQ: Yes" & vbLf & vbLf &
-            "EntryID: A3" & vbLf & "Subject: Old meeting" & vbLf & "Start: 2026-10-01 09:00" & vbLf & "End: 2026-10-01 10:00" & vbLf)
-        IO.File.WriteAllText(IO.Path.Combine(store, "Contacts.txt"),
-            "EntryID: C1" & vbLf & "FullName: Ann Lee" & vbLf & vbLf & "EntryID: C2" & vbLf & "FullName: Bob Ray" & vbLf)
-        IO.File.WriteAllText(IO.Path.Combine(store, "Tasks.txt"),
+            "EntryID: A3" & vbLf & "Subject: Old meeting" & vbLf & "Start: 2026-10-01 09:00" & vbLf & "End: 2026-10-01 10:00" & vbLf,
+            "EntryID: C1" & vbLf & "FullName: Ann Lee" & vbLf & vbLf & "EntryID: C2" & vbLf & "FullName: Bob Ray" & vbLf,
             "EntryID: T1" & vbLf & "Subject: Send invoice" & vbLf & "Status: Completed" & vbLf & vbLf &
             "EntryID: T2" & vbLf & "Subject: Draft report" & vbLf & "Status: In Progress" & vbLf)
-        DeclareRegistry.gp_WritetoReg("software\BRINOMEX\AS100", "OutlookStore", store)
-        Dim db = NewDataFilePath("assistant")
-        GlobalModule.gf_CreateNewFile(db)
-        gDeclartion.AssistantDBConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db
         gDeclartion.ld_StaticStartDate = #12/15/2026 8:00:00 AM#
         gDeclartion.ld_staticEndDate = #12/16/2026#
         gDeclartion.gs_Taskcriteria = "[Status]='Completed'"

@@ -41,6 +41,23 @@ Friend Module TestData
         End Try
     End Function
 
+    ''' <summary>
+    ''' An Outlook store (the stand-in's folder) with the calendar's items, and an empty AssistantDB
+    ''' that the program uses; contacts and tasks, when given, as well.
+    ''' </summary>
+    Public Function NewOutlookStore(ByVal calendar As String, Optional ByVal contacts As String = "", Optional ByVal tasks As String = "") As String
+        Dim store = IO.Path.Combine(IO.Path.GetTempPath(), "outlook-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(store)
+        IO.File.WriteAllText(IO.Path.Combine(store, "Calendar.txt"), calendar)
+        IO.File.WriteAllText(IO.Path.Combine(store, "Contacts.txt"), contacts)
+        IO.File.WriteAllText(IO.Path.Combine(store, "Tasks.txt"), tasks)
+        DeclareRegistry.gp_WritetoReg("software\BRINOMEX\AS100", "OutlookStore", store)
+        Dim db = NewDataFilePath("assistant")
+        GlobalModule.gf_CreateNewFile(db)
+        gDeclartion.AssistantDBConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db
+        Return db
+    End Function
+
     Public Function Scalar(ByVal sql As String) As Object
         Dim cmd = gDeclartion.cnGlobal.CreateCommand()
         cmd.CommandText = sql

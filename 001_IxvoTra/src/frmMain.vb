@@ -100,6 +100,9 @@ Public Class frmMain
         fdbl_TimeIncr = 0.25
         fi_TEDateLimit = 365
         fi_TEDateLimitForward = 365
+        Dim zeroHour As New OleDbCommand("SELECT ParamValue FROM BQSTable WHERE ParamName = ?", cnGlobal)
+        zeroHour.Parameters.AddWithValue("@ParamName", "FRMTIMECARD_ALLOW_ZEROHOUR_ENTRY")
+        AllowZeroHourTE = Val(zeroHour.ExecuteScalar() & "") <> 0
         rbsql.Checked = (gs_DataProvider = "SQL")
         txtDataPath.Text = gs_DBDir
         cmbDatabase.Text = gs_InitialCatalog

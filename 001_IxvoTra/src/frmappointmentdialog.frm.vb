@@ -347,8 +347,10 @@ Partial Public Class frmappointmentdialog
             TE.Memo = txtDescription.Text
             If TE.InsertTimeEntry Then
                 MessageBox.Show(TE.ReturnMessage, "VelroVio Assistant 2009", MessageBoxButtons.OK)
+                fd_TotalTime = fd_TotalTime + TE.TEHours
+                frm_MainApp.lblTotHrs.Text = FormatNumber(fd_TotalTime, 2, TriState.False, TriState.True)
             Else
-                MessageBox.Show(TE.ErrorMessage, "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                strReturn = TE.ErrorMessage
             End If
             TE = Nothing
 

@@ -11,7 +11,8 @@ Namespace BQTimeEntry
     ''' <summary>
     ''' One time entry: the caller sets the project, activity and employee rows, the times and the
     ''' flags, and InsertTimeEntry writes the TimeEntry row with the hours rounded to the minimum
-    ''' increment and the rates of RatesForTimeEntry.
+    ''' increment and the rates of RatesForTimeEntry. With AllowOverTime the hours past the
+    ''' employee's standard go on a second row, as overtime and comp time.
     ''' </summary>
     Public Class TimeEntry
         Inherits BQConnection
@@ -49,6 +50,37 @@ Namespace BQTimeEntry
             Return table.Rows(0).Item(column) & ""
         End Function
 
+        ''' <summary>
+        ''' The hours entered for the employee from the first day up to the last, before this entry.
+        ''' </summary>
+        Private Function HoursEntered(ByVal employeeID As String, ByVal first As Date, ByVal last As Date) As Double
+            Dim cmd As New OleDbCommand("SELECT SUM(aHours) FROM TimeEntry WHERE EmployeeID = ? AND TEDate >= ? AND TEDate < ?", _connection)
+            cmd.Parameters.AddWithValue("@EmployeeID", employeeID)
+            cmd.Parameters.AddWithValue("@First", first)
+            cmd.Parameters.AddWithValue("@Last", last.AddDays(1))
+            Return Val(cmd.ExecuteScalar() & "")
+        End Function
+
+        ''' <summary>
+        ''' The part of the hours past the employee's standard: the day's (StandardDayHours), and the
+        ''' week's (StandardHours, the week from Sunday) where the week reaches it; 0 with no standard.
+        ''' </summary>
+        Private Function HoursPastStandard(ByVal employeeID As String, ByVal hours As Double) As Double
+            Dim past As Double = 0
+            Dim dayStandard As Double = Val(FirstValue(EmployeeTable, "StandardDayHours"))
+            Dim weekStandard As Double = Val(FirstValue(EmployeeTable, "StandardHours"))
+            If dayStandard > 0 Then
+                Dim entered As Double = HoursEntered(employeeID, TEDate.Date, TEDate.Date)
+                past = hours - Math.Min(hours, GeneralTimeEntry.RedoHours(Math.Max(0, dayStandard - entered), MinimumTimeIncrement))
+            End If
+            If weekStandard > 0 Then
+                Dim weekStart As Date = TEDate.Date.AddDays(1 - Weekday(TEDate))
+                Dim entered As Double = HoursEntered(employeeID, weekStart, weekStart.AddDays(6))
+                If entered + hours > weekStandard Then past = hours - GeneralTimeEntry.RedoHours(Math.Max(0, weekStandard - entered), MinimumTimeIncrement)
+            End If
+            Return past
+        End Function
+
         ''' <summary>Writes the row; False with ErrorMessage when a required row is missing or the write fails.</summary>
         Public Function InsertTimeEntry() As Boolean
             Dim projectID As String = FirstValue(ProjectTable, "ProjectID")
@@ -60,54 +92,73 @@ Namespace BQTimeEntry
             End If
             Try
                 Dim hours As Double = GeneralTimeEntry.RedoHours(TEHours, MinimumTimeIncrement)
-                Dim billRate, costRate As Double
-                Dim rates As New RatesForTimeEntry(_connection)
-                rates.ProjectTable = ProjectTable
-                rates.ActivityTable = ActivityTable
-                rates.EmployeeTable = EmployeeTable
-                rates.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = IGNORE_OTRatesFor_COMP_VAC_SICK_HOL
-                rates.GetRates(billRate, costRate)
-
-                Dim cmd As New OleDbCommand("INSERT INTO TimeEntry(TEID,EmployeeID,ProjectID,ProjectName,ActivityID,TEHours,ahours,TEDescription,TEDate,TEBill,TEBillRate,TEcostRate," & _
-                    "TEMemo,TEMemoExists,TEPosted,StartTime,StopTime,TEOT,TEFlag1,TEFlag2,TEFlag3,isSub,TECompTime,LastUpdated,ApprovedBy,ApprovalStatus) " & _
-                    "VALUES(?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)", _connection)
-                With cmd.Parameters
-                    .AddWithValue("@TEID", Guid.NewGuid().ToString())
-                    .AddWithValue("@EmployeeID", employeeID)
-                    .AddWithValue("@ProjectID", projectID)
-                    .AddWithValue("@ProjectName", FirstValue(ProjectTable, "ProjectName"))
-                    .AddWithValue("@ActivityID", activityID)
-                    .AddWithValue("@TEHours", hours)
-                    .AddWithValue("@ahours", aHours)
-                    .AddWithValue("@TEDescription", Description)
-                    .AddWithValue("@TEDate", TEDate.Date)
-                    .AddWithValue("@TEBill", Billable)
-                    .AddWithValue("@TEBillRate", billRate)
-                    .AddWithValue("@TEcostRate", costRate)
-                    .AddWithValue("@TEMemo", Memo)
-                    .AddWithValue("@TEMemoExists", Memo <> "")
-                    .AddWithValue("@TEPosted", IsApproved)
-                    .AddWithValue("@StartTime", CInt(StartTime.TimeOfDay.TotalMinutes))
-                    .AddWithValue("@StopTime", CInt(StopTime.TimeOfDay.TotalMinutes))
-                    .AddWithValue("@TEOT", False)
-                    .AddWithValue("@TEFlag1", Flag1)
-                    .AddWithValue("@TEFlag2", Flag2)
-                    .AddWithValue("@TEFlag3", Flag3)
-                    .AddWithValue("@isSub", False)
-                    .AddWithValue("@TECompTime", False)
-                    .AddWithValue("@LastUpdated", Now.ToUniversalTime())
-                    .AddWithValue("@ApprovedBy", If(IsApproved, ApprovedBy, ""))
-                    .AddWithValue("@ApprovalStatus", ApprovalStatus)
-                End With
-                cmd.ExecuteNonQuery()
-                cmd.Dispose()
+                Dim past As Double = 0
+                If AllowOverTime Then past = HoursPastStandard(employeeID, hours)
+                If past <= 0 Then
+                    InsertRow(employeeID, projectID, activityID, hours, aHours, False, False)
+                ElseIf past >= hours Then
+                    ' The whole entry lies past the standard: comp time, and overtime at the
+                    ' overtime rates only when the employee has AutoOTCheck.
+                    Dim autoOT As Boolean = FirstValue(EmployeeTable, "AutoOTCheck") = "True" OrElse Val(FirstValue(EmployeeTable, "AutoOTCheck")) <> 0
+                    InsertRow(employeeID, projectID, activityID, hours, hours, autoOT, True)
+                Else
+                    InsertRow(employeeID, projectID, activityID, hours - past, hours - past, False, False)
+                    InsertRow(employeeID, projectID, activityID, past, past, True, True)
+                End If
                 ReturnMessage = "Time entry of " & hours.ToString("0.00") & " hours recorded for " & employeeID & " on " & projectID & "."
+                If past > 0 Then ReturnMessage &= " " & past.ToString("0.00") & " hours are past the standard hours and recorded as comp time."
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message
                 Return False
             End Try
         End Function
+
+        ''' <summary>One TimeEntry row; overTime takes the overtime rates.</summary>
+        Private Sub InsertRow(ByVal employeeID As String, ByVal projectID As String, ByVal activityID As String, ByVal hours As Double, ByVal actualHours As Double, ByVal overTime As Boolean, ByVal compTime As Boolean)
+            Dim billRate, costRate As Double
+            Dim rates As New RatesForTimeEntry(_connection)
+            rates.ProjectTable = ProjectTable
+            rates.ActivityTable = ActivityTable
+            rates.EmployeeTable = EmployeeTable
+            rates.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = IGNORE_OTRatesFor_COMP_VAC_SICK_HOL
+            rates.IsOverTime = overTime
+            rates.GetRates(billRate, costRate)
+
+            Dim cmd As New OleDbCommand("INSERT INTO TimeEntry(TEID,EmployeeID,ProjectID,ProjectName,ActivityID,TEHours,ahours,TEDescription,TEDate,TEBill,TEBillRate,TEcostRate," & _
+                "TEMemo,TEMemoExists,TEPosted,StartTime,StopTime,TEOT,TEFlag1,TEFlag2,TEFlag3,isSub,TECompTime,LastUpdated,ApprovedBy,ApprovalStatus) " & _
+                "VALUES(?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)", _connection)
+            With cmd.Parameters
+                .AddWithValue("@TEID", Guid.NewGuid().ToString())
+                .AddWithValue("@EmployeeID", employeeID)
+                .AddWithValue("@ProjectID", projectID)
+                .AddWithValue("@ProjectName", FirstValue(ProjectTable, "ProjectName"))
+                .AddWithValue("@ActivityID", activityID)
+                .AddWithValue("@TEHours", hours)
+                .AddWithValue("@ahours", actualHours)
+                .AddWithValue("@TEDescription", Description)
+                .AddWithValue("@TEDate", TEDate.Date)
+                .AddWithValue("@TEBill", Billable)
+                .AddWithValue("@TEBillRate", billRate)
+                .AddWithValue("@TEcostRate", costRate)
+                .AddWithValue("@TEMemo", Memo)
+                .AddWithValue("@TEMemoExists", Memo <> "")
+                .AddWithValue("@TEPosted", IsApproved)
+                .AddWithValue("@StartTime", CInt(StartTime.TimeOfDay.TotalMinutes))
+                .AddWithValue("@StopTime", CInt(StopTime.TimeOfDay.TotalMinutes))
+                .AddWithValue("@TEOT", overTime)
+                .AddWithValue("@TEFlag1", Flag1)
+                .AddWithValue("@TEFlag2", Flag2)
+                .AddWithValue("@TEFlag3", Flag3)
+                .AddWithValue("@isSub", False)
+                .AddWithValue("@TECompTime", compTime)
+                .AddWithValue("@LastUpdated", Now.ToUniversalTime())
+                .AddWithValue("@ApprovedBy", If(IsApproved, ApprovedBy, ""))
+                .AddWithValue("@ApprovalStatus", ApprovalStatus)
+            End With
+            cmd.ExecuteNonQuery()
+            cmd.Dispose()
+        End Sub
 
     End Class
 
