@@ -1,4 +1,4 @@
-Imports BQUserManagment100.TimeLockRegLic
+Imports Infragistics.Win.UltraWinToolbars
 
 ''' <summary>003's licence and user management console on a data file made from stubs/company.sql.</summary>
 Public Class ConsoleTests
@@ -15,22 +15,25 @@ Public Class ConsoleTests
         Return f
     End Function
 
-    Private Function SummaryRow(ByVal f As frmUserManagment, ByVal code As String) As Infragistics.Win.UltraWinGrid.UltraGridRow
-        For i As Integer = 0 To f.grdSummary.Rows.Count - 1
-            If f.grdSummary.Rows(i).Cells("Codes").Value = code Then Return f.grdSummary.Rows(i)
-        Next
-        Return Nothing
+    ''' <summary>The cell in column of the row whose keyColumn holds key, made the current cell as a click does.</summary>
+    Private Function ClickCell(ByVal grid As DataGridView, ByVal keyColumn As String, ByVal key As String, ByVal column As String) As DataGridViewCell
+        grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(keyColumn).Value) = key).Cells(column)
+        Return grid.CurrentCell
     End Function
 
+    Private Sub ClickTool(ByVal f As frmUserManagment, ByVal key As String)
+        Run(f, "TB_ToolClick", f.TB, New ToolClickEventArgs(f.TB.Tools(key)))
+    End Sub
+
     <Fact>
-    Public Sub EvaluationSeatsStandAndAKeyTypedInIsRefused()
+    Public Sub EvaluationSeatsStandAndAKeyAppliedWithUpdateIsRefused()
         Dim f = OpenConsole()
-        Dim row = SummaryRow(f, "AS")
-        Assert.Equal("5", row.Cells("Users").Value)
-        row.Cells("License Key").Value = "ABCD-EFGH-IJKL-MNOP"
-        f.GetType().GetField("grdSummaryActiveRow", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, row)
+        Dim cell = ClickCell(f.grdSummary, "Codes", "AS", "License Key")
+        Assert.Equal("5", f.grdSummary.ActiveRow.Cells("Users").Value)
+        f.grdSummary.BeginEdit(True)
+        f.grdSummary.EditingControl.Text = "ABCD-EFGH-IJKL-MNOP"
         Using d As New Dialogs
-            Run(f, "cmdUpdateGrdSummary")
+            ClickTool(f, "kSave")
             Assert.True(d.Shown("Invalid Licence Key"))
         End Using
         Assert.Equal("", Scalar("SELECT LicKey FROM BQLicense WHERE ProductCode = 'AS09E'"))
@@ -38,28 +41,34 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub UsersAreAssignedAndUnassignedWithinTheSeats()
+    Public Sub TickingAProductAssignsAndUnassignsTheUserWithinTheSeats()
         Dim f = OpenConsole()
-        Assert.True(Run(f, "cmdGridDetailsUpdate", True, "MJONES", "AS"))
+        Dim cell = ClickCell(f.grdDetails, "ProductsEmployees", "MJONES", "AS")
+        Dim click = Sub() Run(f.grdDetails, "OnCellContentClick", New DataGridViewCellEventArgs(cell.ColumnIndex, cell.RowIndex))
+        click()
         Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM WebUsers WHERE EmployeeID = 'MJONES' AND Misc1 = 'AS09E'"))
-        Run(f, "cmdGridDetailsUpdate", False, "MJONES", "AS")
+        click()
         Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM WebUsers WHERE EmployeeID = 'MJONES'"))
         For Each id As String In New String() {"U1", "U2", "U3", "U4"}
             Scalar("INSERT INTO WebUsers (EmployeeID, Misc1) VALUES ('" & id & "', 'AS09E')")
         Next
         Using d As New Dialogs
-            Assert.False(Run(f, "cmdGridDetailsUpdate", True, "MJONES", "AS"))
+            click()
             Assert.True(d.Shown("Number of authorized users: 5"))
         End Using
         Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM WebUsers WHERE EmployeeID = 'MJONES'"))
+        Assert.False(CBool(cell.Value))
         f.Close()
     End Sub
 
     <Fact>
-    Public Sub SecurityTemplateOfAUserIsWrittenToTheSecurityTable()
+    Public Sub SecurityTemplatePickedInTheUsersGridIsWrittenToTheSecurityTable()
         Dim f = OpenConsole()
-        f.cmbNSS.Text = "Time Entry Only"
-        Run(f, "fp_SecuritySave", True, "MJONES")
+        ClickCell(f.grdDetails, "ProductsEmployees", "MJONES", "EmpNSS")
+        Assert.Same(f.grdDetails, f.cmbNSS.Parent)
+        f.cmbNSS.DroppedDown = True
+        f.cmbNSS.SelectedIndex = f.cmbNSS.FindStringExact("Time Entry Only")
+        f.cmbNSS.DroppedDown = False
         Dim settings = CStr(Scalar("SELECT Settings FROM SecurityTable WHERE ModuleID = 0 AND EmployeeID = 'MJONES'"))
         Assert.EndsWith("|1|1|1|1|0|0|0|0|1|1|1|1|1|1|1|1|1|1|0|0|0|1|0|1|", settings)
         Assert.Equal("Time Entry Only", Scalar("SELECT EmpNSS FROM Employee WHERE EmployeeID = 'MJONES'"))
@@ -67,10 +76,10 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub GridPrintsToAPreview()
+    Public Sub PrintToolShowsAPreview()
         Dim f = OpenConsole()
         Using d As New Dialogs
-            f.grdSummary.PrintPreview()
+            ClickTool(f, "kPrint")
             Assert.True(d.Shown("User Management Screen View. - Printed on"))
         End Using
         f.Close()

@@ -41,19 +41,29 @@ Public Class GroupTests
         g.Close()
     End Sub
 
-    <Fact>
-    Public Sub NewGroupBasedOnAnotherCopiesItsMembersAndCanBeDeletedButNotAll()
-        Dim g = OpenGroup("ENG")
+    ''' <summary>A new group made in frmGroupNew from the groups window; closed is whether its OK closed it.</summary>
+    Private Function NewGroup(ByVal g As frmGrouping, ByVal id As String, ByVal name As String, ByVal basedOn As String) As Boolean
+        Dim closed As Boolean
         Using d As New Dialogs(DialogResult.Yes, Sub(f)
                                                      Dim n = CType(f, frmGroupNew)
-                                                     n.txtNewID.Text = "DES"
-                                                     n.txtNewName.Text = "Designers"
-                                                     n.chkBasedOn.Checked = True
-                                                     n.cmbGroupBasedon.Text = "ENG"
+                                                     n.txtNewID.Text = id
+                                                     n.txtNewName.Text = name
+                                                     n.chkBasedOn.Checked = basedOn <> ""
+                                                     n.cmbGroupBasedon.Text = basedOn
                                                      Run(n, "cmdOK_Click")
+                                                     closed = Not n.Visible
                                                  End Sub)
             Run(g, "cmdNew_Click")
         End Using
+        Return closed
+    End Function
+
+    <Fact>
+    Public Sub NewGroupAlsoBasedOnAnotherIsListedAndCanBeDeletedButNotAll()
+        Dim g = OpenGroup("ENG")
+        Assert.True(NewGroup(g, "QA", "Quality", ""))
+        Assert.Contains("QA", g.cmbGroupID.Items.Cast(Of String)())
+        Assert.True(NewGroup(g, "DES", "Designers", "ENG"))
         Assert.Equal("Designers", Scalar("SELECT EGName FROM EmployeeGroup WHERE EGID = 'DES'"))
         Assert.Equal(1L, Members("DES"))
         Using d As New Dialogs(DialogResult.Yes)
@@ -70,10 +80,10 @@ Public Class GroupTests
     <Fact>
     Public Sub MembersAreExportedForExcelAndTheGroupPrinted()
         Dim g = OpenGroup("ENG")
-        Dim file = mdlGProc.gp_SendToExcel(g.gridGrouped)
-        Dim text = IO.File.ReadAllText(file)
-        Assert.Contains("urn:schemas-microsoft-com:office:spreadsheet", text)
-        Assert.Contains(">JSMITH<", text)
+        Run(g, "PopUpMenu_ToolClick", g, New Infragistics.Win.UltraWinToolbars.ToolClickEventArgs(g.PopUpMenu.Tools("Export")))
+        Dim text = IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetTempPath(), "gridUnGrouped.xls"))
+        Assert.Contains(">MJONES<", text)
+        Assert.DoesNotContain(">JSMITH<", text)
         Using d As New Dialogs
             Run(g, "cmdPrint_Click")
             Assert.True(d.Shown("Employee Groups"))

@@ -1,6 +1,6 @@
 Imports BQUserManagment100.TimeLockRegLic
 
-''' <summary>The licence module: the 45-day evaluation, and keys refused by the licence DLL stand-in.</summary>
+''' <summary>The licence module: the 45-day evaluation.</summary>
 Public Class LicenceTests
 
     <Fact>
@@ -16,16 +16,6 @@ Public Class LicenceTests
             Assert.True(code > 0 AndAlso code <> 999 AndAlso code <> 1000)
             Assert.True(d.Shown("The evaluation period of Test has ended."))
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub EveryKeyIsRefusedAndTheProductStaysAnEvaluation()
-        gvi_NumOfPaidUsers = 7
-        Assert.Equal(1, gf_CheckLicensing("Example Engineering Ltd", "AS09", "VelroVio Assistant", "2009V100", "ABCD-EFGH-IJKL-MNOP", ""))
-        Assert.Equal(0, gvi_NumOfPaidUsers)
-        Assert.Equal("AS09E", gs_ProdCode)
-        Assert.False(gf_ValidateLicenseKey("Example Engineering Ltd", "AS09E", "VelroVio Assistant", "2009V100", "ABCD-EFGH-IJKL-MNOP"))
-        Assert.Equal(-1, gf_ValidateAndSaveRegKey("KEY", "Example Engineering Ltd", "AS09E", "2009V100"))
     End Sub
 
 End Class

@@ -419,10 +419,9 @@ BQTLock_ERR:
                 ' row in grdDetails whose ProductsEmployees cell holds the employee ID.
                 sEmpID = CStr(grdDetails.ActiveRow.Cells("ProductsEmployees").Value)
                 Try
-                    ' A null or non-Boolean cell throws InvalidCastException, which leaves the
-                    ' flag False.
+                    ' A missing column, or a null or non-Boolean cell, leaves the flag False.
                     bIsSupervisor = CBool(grdDetails.ActiveRow.Cells("WELLEZA").Value)
-                Catch ex As System.InvalidCastException
+                Catch ex As Exception
 
                 End Try
                 fp_SecuritySave(True, sEmpID)

@@ -783,6 +783,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Private _dirtyRow As Integer = -1
         Private _original As Object()
         Private _applying As Boolean
+        Private _clickCommitted As Boolean
         Public UseOsThemes As DefaultableBoolean
         Public UseFlatMode As DefaultableBoolean
         Public FlatMode As Boolean
@@ -987,9 +988,12 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         End Sub
 
         ''' <summary>Ends the edit in progress and commits it to the table.</summary>
+        ''' <summary>The row's edits committed as when the row is left: its cell deactivated, then BeforeRowUpdate.</summary>
         Public Sub UpdateData()
             EndEdit()
-            If CurrentCell IsNot Nothing Then CommitRow(CurrentCell.RowIndex)
+            If CurrentCell Is Nothing OrElse CurrentCell.RowIndex <> _dirtyRow Then Return
+            RaiseEvent BeforeCellDeactivate(Me, New CancelEventArgs)
+            CommitRow(CurrentCell.RowIndex)
         End Sub
 
         Public Sub PerformAction(ByVal action As UltraGridAction)
@@ -1107,12 +1111,31 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Protected Overrides Sub OnCellEnter(ByVal e As DataGridViewCellEventArgs)
             MyBase.OnCellEnter(e)
             If _table IsNot Nothing AndAlso e.RowIndex >= 0 AndAlso e.RowIndex < _table.DefaultView.Count Then
-                RaiseEvent BeforeCellActivate(Me, New CancelableCellEventArgs With {.Cell = Rows(e.RowIndex).Cells(MyBase.Columns(e.ColumnIndex).Name)})
+                Dim cell As UltraGridCell = Rows(e.RowIndex).Cells(MyBase.Columns(e.ColumnIndex).Name)
+                RaiseEvent BeforeCellActivate(Me, New CancelableCellEventArgs With {.Cell = cell})
+                ShowValueList(cell, e.RowIndex, e.ColumnIndex)
             End If
+        End Sub
+
+        ''' <summary>A cell whose column takes its values from a drop-down: the drop-down shown over the cell, its pick written to the cell.</summary>
+        Private Sub ShowValueList(ByVal cell As UltraGridCell, ByVal rowIndex As Integer, ByVal columnIndex As Integer)
+            Dim list As UltraCombo = TryCast(cell.Column.ValueList, UltraCombo)
+            If list Is Nothing Then Return
+            If list.Parent IsNot Me Then
+                list.Parent = Me
+                AddHandler list.SelectionChangeCommitted, Sub() If CurrentCell IsNot Nothing Then Rows(CurrentCell.RowIndex).Cells(MyBase.Columns(CurrentCell.ColumnIndex).Name).Value = list.Value
+            End If
+            list.Bounds = GetCellDisplayRectangle(columnIndex, rowIndex, False)
+            list.ShowValue(cell.Value)
+            list.Visible = True
+            list.BringToFront()
         End Sub
 
         Protected Overrides Sub OnCellLeave(ByVal e As DataGridViewCellEventArgs)
             RaiseEvent BeforeCellDeactivate(Me, New CancelEventArgs)
+            For Each c As Control In Controls
+                If TypeOf c Is UltraCombo Then c.Visible = False
+            Next
             MyBase.OnCellLeave(e)
         End Sub
 
@@ -1122,21 +1145,29 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             If Not e.Cancel Then RaiseEvent AfterEnterEditMode(Me, EventArgs.Empty)
         End Sub
 
+        ''' <summary>BeforeCellUpdate while the cell still holds its old value; the edit undone when it is cancelled.</summary>
+        Private Function CellUpdateCancelled(ByVal rowIndex As Integer, ByVal columnIndex As Integer, ByVal newValue As Object) As Boolean
+            If _clickCommitted OrElse Not IsCurrentCellInEditMode OrElse Convert.ToString(newValue) = Convert.ToString(CurrentCell.FormattedValue) Then Return False
+            If _table Is Nothing OrElse rowIndex >= _table.DefaultView.Count Then Return False
+            Dim args As New BeforeCellUpdateEventArgs With {.Cell = Rows(rowIndex).Cells(MyBase.Columns(columnIndex).Name), .NewValue = newValue}
+            RaiseEvent BeforeCellUpdate(Me, args)
+            If args.Cancel Then CancelEdit()
+            Return args.Cancel
+        End Function
+
         Protected Overrides Sub OnCellValidating(ByVal e As DataGridViewCellValidatingEventArgs)
             MyBase.OnCellValidating(e)
-            If IsCurrentCellDirty AndAlso _table IsNot Nothing AndAlso e.RowIndex < _table.DefaultView.Count Then
-                Dim args As New BeforeCellUpdateEventArgs With {.Cell = Rows(e.RowIndex).Cells(MyBase.Columns(e.ColumnIndex).Name), .NewValue = e.FormattedValue}
-                RaiseEvent BeforeCellUpdate(Me, args)
-                If args.Cancel Then
-                    e.Cancel = True
-                    CancelEdit()
-                End If
-            End If
+            If CellUpdateCancelled(e.RowIndex, e.ColumnIndex, e.FormattedValue) Then e.Cancel = True
         End Sub
 
-        Protected Overrides Sub OnCurrentCellDirtyStateChanged(ByVal e As EventArgs)
-            MyBase.OnCurrentCellDirtyStateChanged(e)
-            If IsCurrentCellDirty AndAlso TypeOf CurrentCell Is DataGridViewCheckBoxCell Then CommitEdit(DataGridViewDataErrorContexts.Commit)
+        ''' <summary>A check box clicked: BeforeCellUpdate first, then the tick committed unless it is cancelled.</summary>
+        Protected Overrides Sub OnCellContentClick(ByVal e As DataGridViewCellEventArgs)
+            MyBase.OnCellContentClick(e)
+            If Not TypeOf CurrentCell Is DataGridViewCheckBoxCell Then Return
+            If CellUpdateCancelled(e.RowIndex, e.ColumnIndex, CurrentCell.EditedFormattedValue) Then Return
+            _clickCommitted = True
+            EndEdit()
+            _clickCommitted = False
         End Sub
 
         ''' <summary>A row left with edits in progress: BeforeRowUpdate, and the edits undone when it is cancelled.</summary>
@@ -1222,12 +1253,31 @@ Namespace Global.Infragistics.Win.UltraWinGrid
                     Next
                     value = t
                 End If
+                If _table IsNot Nothing Then RemoveHandler _table.DefaultView.ListChanged, AddressOf TableChanged
                 _table = TryCast(value, DataTable)
                 _layout.Bind(_table)
-                If _table IsNot Nothing Then RaiseEvent InitializeLayout(Me, New InitializeLayoutEventArgs(_layout))
+                If _table IsNot Nothing Then
+                    RaiseEvent InitializeLayout(Me, New InitializeLayoutEventArgs(_layout))
+                    AddHandler _table.DefaultView.ListChanged, AddressOf TableChanged
+                End If
                 Fill()
             End Set
         End Property
+
+        ''' <summary>The value shown without the pick events, as when the combo serves a grid cell.</summary>
+        Friend Sub ShowValue(ByVal shown As Object)
+            _filling = True
+            Try
+                Value = shown
+            Finally
+                _filling = False
+            End Try
+        End Sub
+
+        ''' <summary>Rows added to the table or changed after binding are shown in the list.</summary>
+        Private Sub TableChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
+            Fill()
+        End Sub
 
         Private Sub Fill()
             _filling = True
