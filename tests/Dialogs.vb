@@ -1,8 +1,4 @@
-''' <summary>
-''' Answers the message boxes that a routine shows while it runs (OK, or the answer given), closes
-''' its print previews, and keeps their texts, so that a test can run the program's own code that
-''' talks to the user.
-''' </summary>
+''' <summary>Answers the message boxes (OK, or the answer given) and closes the print previews that a routine shows, keeping their texts.</summary>
 Friend Class Dialogs
     Implements IDisposable
 

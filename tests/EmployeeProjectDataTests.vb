@@ -1,10 +1,8 @@
-Imports IxvoTra
-
 ''' <summary>The public time-entry classes: the activities an employee may log on a project.</summary>
 Public Class EmployeeProjectDataTests
 
     <Fact>
-    Public Sub RowIsSavedOnceAndItsUnitsReadBackInBothNamespaces()
+    Public Sub RowIsSavedOnceReadBackInBothNamespacesAndDeleted()
         OpenCompanyFile()
         Dim data As New BQTimeEntry.EmployeeProjectData(gDeclartion.cnGlobal, BQTimeEntry.DataBaseType.MSAccess)
         data.ProjectID = "P-100"
@@ -19,6 +17,9 @@ Public Class EmployeeProjectDataTests
         other.ProjectID = "P-100"
         other.EmployeeID = "JSMITH"
         Assert.Equal(12.0, other.GetUnits("DESIGN"))
+        data.LineID = Scalar("SELECT LineID FROM EmployeeProjectData")
+        Assert.True(data.DeleteRecord())
+        Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM EmployeeProjectData"))
     End Sub
 
 End Class

@@ -41,22 +41,27 @@ Public Class GroupTests
         g.Close()
     End Sub
 
-    ''' <summary>A new group made in frmGroupNew from the groups window; closed is whether its OK closed it.</summary>
+    Private groupTyped As String()
+    Private closedByOK As Boolean
+
+    ''' <summary>A new group made in frmGroupNew from the groups window; True when its OK closed it.</summary>
     Private Function NewGroup(ByVal g As frmGrouping, ByVal id As String, ByVal name As String, ByVal basedOn As String) As Boolean
-        Dim closed As Boolean
-        Using d As New Dialogs(DialogResult.Yes, Sub(f)
-                                                     Dim n = CType(f, frmGroupNew)
-                                                     n.txtNewID.Text = id
-                                                     n.txtNewName.Text = name
-                                                     n.chkBasedOn.Checked = basedOn <> ""
-                                                     n.cmbGroupBasedon.Text = basedOn
-                                                     Run(n, "cmdOK_Click")
-                                                     closed = Not n.Visible
-                                                 End Sub)
+        groupTyped = New String() {id, name, basedOn}
+        Using d As New Dialogs(DialogResult.Yes, AddressOf FillNewGroup)
             Run(g, "cmdNew_Click")
         End Using
-        Return closed
+        Return closedByOK
     End Function
+
+    Private Sub FillNewGroup(ByVal f As Form)
+        Dim n = CType(f, frmGroupNew)
+        n.txtNewID.Text = groupTyped(0)
+        n.txtNewName.Text = groupTyped(1)
+        n.chkBasedOn.Checked = groupTyped(2) <> ""
+        n.cmbGroupBasedon.Text = groupTyped(2)
+        Run(n, "cmdOK_Click")
+        closedByOK = Not n.Visible
+    End Sub
 
     <Fact>
     Public Sub NewGroupAlsoBasedOnAnotherIsListedAndCanBeDeletedButNotAll()

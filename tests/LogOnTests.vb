@@ -1,108 +1,76 @@
-Imports IxvoTra
-
-''' <summary>frmPassword's log-on: seat, password, the BQUsers row and the user's rights.</summary>
+''' <summary>frmPassword's log-on, at start and again from the main window: seat, password, the BQUsers row and the user's rights.</summary>
 Public Class LogOnTests
 
-    Private Function LogOn(ByVal userID As String, ByVal password As String, ByVal dialogs As Dialogs) As frmPassword
+    Private Sub NewFile(ByVal paidUsers As Integer)
         OpenCompanyFile()
         TimeLockRegLic.gs_ProdCode = "AS09E"
-        TimeLockRegLic.gvi_NumOfPaidUsers = 5
-        gDeclartion.frm_MainApp = Nothing
-        gDeclartion.LoginSucess = False
-        Dim f As New frmPassword
-        f.txtid.Text = userID
-        f.txtpw.Text = password
-        Run(f, "cmdok_Click", f, EventArgs.Empty)
-        Return f
+        TimeLockRegLic.gvi_NumOfPaidUsers = paidUsers
+    End Sub
+
+    ''' <summary>frmPassword's OK with the ID and password typed; again is the main window's Log on again.</summary>
+    Private Function LogOn(ByVal userID As String, ByVal password As String, Optional ByVal again As Boolean = False) As Dialogs
+        frm_MainApp = If(again, New frmMain With {.Applogin = True}, Nothing)
+        LoginSucess = again
+        frm_PassApp = New frmPassword
+        frm_PassApp.txtid.Text = userID
+        frm_PassApp.txtpw.Text = password
+        Using d As New Dialogs
+            Run(frm_PassApp, "cmdok_Click", frm_PassApp, EventArgs.Empty)
+            Return d
+        End Using
     End Function
 
     <Fact>
     Public Sub RightPasswordLogsOnWithARowForThisComputerAndTheUsersRights()
-        Array.Clear(gDeclartion.gi_TimeEntrySec, 0, gDeclartion.gi_TimeEntrySec.Length)
-        Using d As New Dialogs
-            LogOn("JSMITH", "john", d)
-            Assert.Empty(d.Messages)
-        End Using
-        Assert.True(gDeclartion.LoginSucess)
-        Assert.Equal("JSMITH", gDeclartion.gs_UserID)
+        NewFile(5)
+        Array.Clear(gi_TimeEntrySec, 0, gi_TimeEntrySec.Length)
+        Assert.Empty(LogOn("JSMITH", "john").Messages)
+        Assert.True(LoginSucess)
+        Assert.Equal("JSMITH", gs_UserID)
         Assert.Equal(Environment.MachineName, Scalar("SELECT Misc2 FROM BQUsers WHERE EmployeeID = 'JSMITH'"))
-        Assert.Equal(CByte(1), gDeclartion.gi_TimeEntrySec(3))
+        Assert.Equal(CByte(1), gi_TimeEntrySec(3))
         Assert.Equal("JSMITH", DeclareRegistry.gf_GetfromReg("software\BRINOMEX\AS100", "tempDbuid"))
     End Sub
 
     <Fact>
     Public Sub WrongPasswordOrNoSeatIsRefused()
-        Using d As New Dialogs
-            LogOn("SUPERVISOR", "wrong", d)
-            Assert.True(d.Shown("invalid User ID or"))
-        End Using
-        Assert.False(gDeclartion.LoginSucess)
-        Using d As New Dialogs
-            LogOn("MJONES", "", d)
-            Assert.True(d.Shown("not marked as  VelroVio Assistant user"))
-        End Using
-        Assert.False(gDeclartion.LoginSucess)
+        NewFile(5)
+        Assert.True(LogOn("SUPERVISOR", "wrong").Shown("invalid User ID or"))
+        Assert.False(LoginSucess)
+        Assert.True(LogOn("MJONES", "").Shown("not marked as  VelroVio Assistant user"))
+        Assert.False(LoginSucess)
         Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM BQUsers"))
-    End Sub
-
-    <Fact>
-    Public Sub MoreUsersThanPaidSeatsAreRefusedByTheUserLog()
-        OpenCompanyFile()
-        TimeLockRegLic.gs_ProdCode = "AS09E"
-        Scalar("INSERT INTO BQUsers (EmployeeID, Misc1, Misc2) VALUES ('MJONES', 'AS09E', 'PC1')")
-        Scalar("INSERT INTO BQUsers (EmployeeID, Misc1, Misc2) VALUES ('SUPERVISOR', 'AS09E', 'PC2')")
-        TimeLockRegLic.gvi_NumOfPaidUsers = 1
-        Using d As New Dialogs
-            Assert.Equal(0, GlobalModule.gf_UserLog("JSMITH", "LOGON"))
-            Assert.True(d.Shown("Number of purchased licenses = 1"))
-        End Using
-        Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM BQUsers WHERE EmployeeID = 'JSMITH'"))
     End Sub
 
     <Fact>
     Public Sub CancelWhileLoggingOnAgainOnlyClosesTheWindow()
         OpenCompanyFile()
-        Dim main As New frmMain With {.Applogin = True}
-        gDeclartion.frm_MainApp = main
-        gDeclartion.gi_PassswordCancel = 0
+        frm_MainApp = New frmMain With {.Applogin = True}
+        gi_PassswordCancel = 0
         Dim f As New frmPassword
         f.Show()
         Run(f, "cmdcancel_Click", f, EventArgs.Empty)
         Assert.True(f.IsDisposed)
-        Assert.Equal(0, gDeclartion.gi_PassswordCancel)
-        gDeclartion.frm_MainApp = Nothing
+        Assert.Equal(0, gi_PassswordCancel)
+        frm_MainApp = Nothing
     End Sub
 
     <Fact>
     Public Sub LogOnAgainIsRefusedWithoutAWebUsersRowOrASeatAndTheUserStays()
-        OpenCompanyFile()
-        TimeLockRegLic.gs_ProdCode = "AS09E"
-        TimeLockRegLic.gvi_NumOfPaidUsers = 2
-        gDeclartion.gs_UserID = "SUPERVISOR"
+        NewFile(2)
+        gs_UserID = "SUPERVISOR"
         GlobalModule.gf_UserLog("SUPERVISOR", "LOGON")
-        gDeclartion.frm_MainApp = New frmMain With {.Applogin = True}
-        For Each attempt As String() In {New String() {"MJONES", "mjones", "not marked as  VelroVio Assistant user"}, New String() {"JSMITH", "john", "Number of purchased licenses = 2"}}
-            If attempt(0) = "JSMITH" Then
-                Scalar("INSERT INTO BQUsers (UserID, EmployeeID, Misc1, Misc2) VALUES ('u1', 'MJONES', 'AS09E', 'PC1'), ('u2', 'JSMITH', 'AS09E', 'PC2')")
-            End If
-            gDeclartion.frm_PassApp = New frmPassword
-            gDeclartion.frm_PassApp.txtid.Text = attempt(0)
-            gDeclartion.frm_PassApp.txtpw.Text = attempt(1)
-            Using d As New Dialogs
-                Run(gDeclartion.frm_PassApp, "cmdok_Click", gDeclartion.frm_PassApp, EventArgs.Empty)
-                Assert.True(d.Shown(attempt(2)))
-            End Using
-            Assert.Equal("SUPERVISOR", gDeclartion.gs_UserID)
-            Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM BQUsers WHERE EmployeeID = 'SUPERVISOR'"))
-        Next
+        Assert.True(LogOn("MJONES", "mjones", True).Shown("not marked as  VelroVio Assistant user"))
+        Assert.Equal("SUPERVISOR", gs_UserID)
+        Scalar("INSERT INTO BQUsers (UserID, EmployeeID, Misc1, Misc2) VALUES ('u1', 'MJONES', 'AS09E', 'PC1'), ('u2', 'JSMITH', 'AS09E', 'PC2')")
+        Assert.True(LogOn("JSMITH", "john", True).Shown("Number of purchased licenses = 2"))
+        Assert.Equal("SUPERVISOR", gs_UserID)
+        Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM BQUsers WHERE EmployeeID = 'SUPERVISOR'"))
         Scalar("DELETE FROM BQUsers WHERE Misc2 LIKE 'PC%'")
-        gDeclartion.frm_PassApp = New frmPassword
-        gDeclartion.frm_PassApp.txtid.Text = "JSMITH"
-        gDeclartion.frm_PassApp.txtpw.Text = "john"
-        Run(gDeclartion.frm_PassApp, "cmdok_Click", gDeclartion.frm_PassApp, EventArgs.Empty)
-        Assert.Equal("JSMITH", gDeclartion.gs_UserID)
+        LogOn("JSMITH", "john", True)
+        Assert.Equal("JSMITH", gs_UserID)
         Assert.Equal("JSMITH", Scalar("SELECT EmployeeID FROM BQUsers"))
-        gDeclartion.frm_MainApp = Nothing
+        frm_MainApp = Nothing
     End Sub
 
 End Class

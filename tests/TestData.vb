@@ -1,5 +1,3 @@
-Imports IxvoTra
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>A company data file made from stubs/company.sql, with the program pointed at it.</summary>
@@ -13,22 +11,14 @@ Friend Module TestData
     Public Function OpenCompanyFile() As String
         Dim path As String = NewDataFilePath("company")
         IO.File.Create(path).Close()
-        gDeclartion.cnGlobal.Close()
-        gDeclartion.Num_of_open_Cn = 0
-        gDeclartion.gs_ConnectString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & path & ";Jet OLEDB:Database Password=admin"
+        cnGlobal.Close()
+        Num_of_open_Cn = 0
+        gs_ConnectString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & path & ";Jet OLEDB:Database Password=admin"
         GlobalModule.gp_cnGlobal(True)
-        Dim cmd = gDeclartion.cnGlobal.CreateCommand()
+        Dim cmd = cnGlobal.CreateCommand()
         cmd.CommandText = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "company.sql"))
         cmd.ExecuteNonQuery()
         Return path
-    End Function
-
-    ''' <summary>An open connection of the program's own OleDb classes on the file.</summary>
-    Public Function OpenConnection(ByVal path As String) As Object
-        Dim type = GetType(GlobalModule).Assembly.GetType("System.Data.OleDb.OleDbConnection")
-        Dim conn As Object = Activator.CreateInstance(type, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & path)
-        conn.Open()
-        Return conn
     End Function
 
     ''' <summary>Runs a routine that is not public, as the form's own event would.</summary>
@@ -41,11 +31,8 @@ Friend Module TestData
         End Try
     End Function
 
-    ''' <summary>
-    ''' An Outlook store (the stand-in's folder) with the calendar's items, and an empty AssistantDB
-    ''' that the program uses; contacts and tasks, when given, as well.
-    ''' </summary>
-    Public Function NewOutlookStore(ByVal calendar As String, Optional ByVal contacts As String = "", Optional ByVal tasks As String = "") As String
+    ''' <summary>An Outlook store (the stand-in's folder) with these items, and an empty AssistantDB for the program.</summary>
+    Public Sub NewOutlookStore(ByVal calendar As String, Optional ByVal contacts As String = "", Optional ByVal tasks As String = "")
         Dim store = IO.Path.Combine(IO.Path.GetTempPath(), "outlook-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(store)
         IO.File.WriteAllText(IO.Path.Combine(store, "Calendar.txt"), calendar)
@@ -54,12 +41,11 @@ Friend Module TestData
         DeclareRegistry.gp_WritetoReg("software\BRINOMEX\AS100", "OutlookStore", store)
         Dim db = NewDataFilePath("assistant")
         GlobalModule.gf_CreateNewFile(db)
-        gDeclartion.AssistantDBConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db
-        Return db
-    End Function
+        AssistantDBConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & db
+    End Sub
 
     Public Function Scalar(ByVal sql As String) As Object
-        Dim cmd = gDeclartion.cnGlobal.CreateCommand()
+        Dim cmd = cnGlobal.CreateCommand()
         cmd.CommandText = sql
         Return cmd.ExecuteScalar()
     End Function

@@ -1,5 +1,3 @@
-Imports IxvoTra
-
 ''' <summary>Updates from the folder that the setting names, and the error report.</summary>
 Public Class UpdateTests
 
@@ -22,28 +20,37 @@ Public Class UpdateTests
         shown.Close()
     End Sub
 
+    ''' <summary>The host the report was sent to, and the report.</summary>
+    Private Function Answer(ByVal request As Threading.Tasks.Task(Of Net.HttpListenerContext)) As String
+        Dim report = request.Result.Request.Url.Host & " " & New IO.StreamReader(request.Result.Request.InputStream).ReadToEnd()
+        request.Result.Response.Close()
+        Return report
+    End Function
+
     <Fact>
-    Public Sub ErrorReportIsHandedToTheAddressOrTheUserIsTold()
+    Public Sub ErrorIsShownAndItsReportHandedOnOrTheUserIsTold()
+        Dim port = 20000 + New Random().Next(20000)
         Dim listener As New Net.HttpListener
-        Dim prefix = "http://127.0.0.1:" & (20000 + New Random().Next(20000)) & "/"
-        listener.Prefixes.Add(prefix)
+        listener.Prefixes.Add("http://+:" & port & "/")
         listener.Start()
-        Dim received As String = Nothing
-        Dim serve = Threading.Tasks.Task.Run(Sub()
-                                                 Dim c = listener.GetContext()
-                                                 received = New IO.StreamReader(c.Request.InputStream).ReadToEnd()
-                                                 c.Response.Close()
-                                             End Sub)
-        Dim report As New BQInstrument100.frmSendMessage
-        report.SetBRINOMEXServerAddress = prefix & "SendExceptionData.asp"
-        Assert.True(report.SendErrorsToBRINOMEX("", "", "IxvoTra.frmMain", "AS09E", New InvalidOperationException("Broken sync")))
-        serve.Wait(5000)
-        listener.Stop()
-        Assert.Contains("Broken+sync", received)
-        Using d As New Dialogs
-            Assert.False(report.SendErrorsToBRINOMEX("", "", "IxvoTra.frmMain", "AS09E", New InvalidOperationException("Broken sync")))
-            Assert.True(d.Shown("could not be sent"))
-        End Using
+        Dim received = listener.GetContextAsync().ContinueWith(AddressOf Answer)
+        Dim direct = Net.WebRequest.DefaultWebProxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", port)
+        For Each served As Boolean In New Boolean() {True, False}
+            Using d As New Dialogs
+                Try
+                    Throw New InvalidOperationException("Broken sync")
+                Catch ex As Exception
+                    GlobalModule.gp_ExceptionHandler(ex)
+                End Try
+                Assert.True(d.Shown("Error Message: Broken sync"))
+                Assert.Equal(Not served, d.Shown("could not be sent"))
+            End Using
+            listener.Stop()
+        Next
+        Net.WebRequest.DefaultWebProxy = direct
+        Assert.StartsWith("errors.example ", received.Result)
+        Assert.Contains("Broken+sync", received.Result)
     End Sub
 
 End Class

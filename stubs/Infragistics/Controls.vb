@@ -230,7 +230,6 @@ Namespace Global.Infragistics.Win.UltraWinSchedule
 
     Public Class Reminder
         Public Enabled As Boolean
-        Public DisplayInterval As Integer
         Public DisplayIntervalUnits As DisplayIntervalUnits
     End Class
 

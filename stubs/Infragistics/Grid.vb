@@ -15,13 +15,11 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         None = 0
         Ascending = 1
         Descending = 2
-        Disabled = 3
     End Enum
     Public Enum CellClickAction
         [Default]
         Edit
         RowSelect
-        CellSelect
     End Enum
     Public Enum HeaderClickAction
         [Default]
@@ -43,44 +41,31 @@ Namespace Global.Infragistics.Win.UltraWinGrid
     End Enum
     Public Enum AllowColSizing
         [Default]
-        None
         Free
-        Synchronized
     End Enum
     Public Enum AllowColMoving
         [Default]
-        NotAllowed
-        WithinBand
         WithinGroup
     End Enum
     Public Enum AllowColSwapping
         [Default]
         NotAllowed
-        WithinBand
-        WithinGroup
     End Enum
     Public Enum Activation
         AllowEdit
-        ActivateOnly
-        NoEdit
         Disabled
     End Enum
     Public Enum TipStyle
         [Default]
         Show
-        Hide
     End Enum
     Public Enum RowSelectorHeaderStyle
         [Default]
-        None
-        ExtendFirstColumn
-        SeparateElement
         ColumnChooserButton
     End Enum
     Public Enum ExcludeFromColumnChooser
         [Default]
         [True]
-        [False]
     End Enum
     Public Enum ScrollBounds
         Scroll
@@ -88,12 +73,10 @@ Namespace Global.Infragistics.Win.UltraWinGrid
     End Enum
     Public Enum ScrollStyle
         [Default]
-        Deferred
         Immediate
     End Enum
     Public Enum ViewStyleBand
         Vertical
-        Horizontal
         OutlookGroupBy
     End Enum
     Public Enum UltraGridAction
@@ -117,7 +100,6 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         None = 0
         InEdit = 1
         Row = 2
-        Cell = 4
     End Enum
     Public Enum ChildRow
         First
@@ -127,52 +109,40 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         First
         Last
         [Next]
-        Previous
     End Enum
     Public Enum VisibleRelation
         First
         Last
         [Next]
-        Previous
     End Enum
     Public Enum GridRowType
         DataRow
-        GroupByRow
     End Enum
     Public Enum ColumnStyle
         [Default]
-        Edit
         CheckBox
-        DropDown
     End Enum
     Public Enum FilterComparisionOperator
         Equals
-        NotEquals
-        [Like]
     End Enum
     Public Enum FixedRowStyle
         [Default]
         Top
-        Bottom
     End Enum
     Public Enum FixedRowIndicator
         [Default]
         None
-        Button
     End Enum
     Public Enum FixedRowSortOrder
         [Default]
-        Sorted
         FixOrder
     End Enum
     Public Enum SpecialRowSeparator
         [Default]
-        None
         FixedRows
     End Enum
     Public Enum MultipleBandSupport
         [Default]
-        SingleBandOnly
         ShowBandSelectionUI
     End Enum
     Public Enum ColumnChooserStyle
@@ -1394,8 +1364,6 @@ End Namespace
 Namespace Global.Infragistics.Win.UltraWinMaskedEdit
     Public Enum MaskMode
         Raw
-        IncludeLiterals
-        IncludePromptChars
         IncludeBoth
     End Enum
 End Namespace

@@ -16,14 +16,12 @@ Namespace Global.Infragistics.Win.UltraWinToolbars
         ImageOnlyAlways
         ImageOnlyOnToolbars
         TextOnlyAlways
-        DefaultForToolType
     End Enum
     Public Enum DockedPosition
         Top
         Bottom
         Left
         Right
-        Floating
     End Enum
 
     Public Class AppearancesHolder

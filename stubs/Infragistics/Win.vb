@@ -15,9 +15,7 @@ Namespace Global.Infragistics.Win
     End Enum
     Public Enum VAlign
         [Default]
-        Top
         Middle
-        Bottom
     End Enum
     Public Enum GradientStyle
         [Default]
@@ -58,11 +56,9 @@ Namespace Global.Infragistics.Win
     Public Enum TextPlacement
         [Default]
         Left
-        BelowImage
     End Enum
     Public Enum ValueListDisplayStyle
         [Default]
-        DisplayText
         Picture
     End Enum
     <Flags()> Public Enum DrawPhase
@@ -73,9 +69,6 @@ Namespace Global.Infragistics.Win
     End Enum
     <Flags()> Public Enum SpecialKeys
         None = 0
-        Shift = 1
-        Ctrl = 2
-        Alt = 4
     End Enum
 
     Public Class FontData

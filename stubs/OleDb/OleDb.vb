@@ -25,7 +25,6 @@ Namespace Global.System.Data.OleDb
 
     Public NotInheritable Class OleDbConnection
         Inherits DbConnection
-        Implements ICloneable
 
         Private Shared factory As DbProviderFactory
         Private _connectionString As String = ""
@@ -117,10 +116,6 @@ Namespace Global.System.Data.OleDb
             Return New OleDbCommand("", Me)
         End Function
 
-        Public Function Clone() As Object Implements ICloneable.Clone
-            Return New OleDbConnection(_connectionString)
-        End Function
-
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)
             If disposing Then Close()
             MyBase.Dispose(disposing)
@@ -157,10 +152,6 @@ Namespace Global.System.Data.OleDb
             Dim p As New OleDbParameter(parameterName, value)
             list.Add(p)
             Return p
-        End Function
-        Public Overloads Function Add(ByVal parameter As OleDbParameter) As OleDbParameter
-            list.Add(parameter)
-            Return parameter
         End Function
         Public Overrides Function Add(ByVal value As Object) As Integer
             list.Add(CType(value, OleDbParameter))
@@ -253,7 +244,6 @@ Namespace Global.System.Data.OleDb
 
     Public NotInheritable Class OleDbCommand
         Inherits DbCommand
-        Implements ICloneable
 
         Private ReadOnly _parameters As New OleDbParameterCollection
         Public Overrides Property CommandText() As String = ""
@@ -265,9 +255,6 @@ Namespace Global.System.Data.OleDb
         Public Shadows Property Transaction() As DbTransaction
 
         Public Sub New()
-        End Sub
-        Public Sub New(ByVal commandText As String)
-            Me.CommandText = commandText
         End Sub
         Public Sub New(ByVal commandText As String, ByVal connection As OleDbConnection)
             Me.CommandText = commandText
@@ -325,7 +312,7 @@ Namespace Global.System.Data.OleDb
             Return value
         End Function
 
-        ''' <summary>Jet SQL that SQLite reads otherwise: True/False and #date# literals.</summary>
+        ''' <summary>Jet SQL that SQLite reads otherwise: True/False, #date# and {GUID} literals (GUIDs are kept as 16-byte blobs).</summary>
         Friend Shared Function Translate(ByVal sql As String) As String
             Dim parts As String() = Regex.Split(sql, "('(?:[^']|'')*')")
             For i As Integer = 0 To parts.Length - 1 Step 2
@@ -333,6 +320,7 @@ Namespace Global.System.Data.OleDb
                 s = Regex.Replace(s, "\bTrue\b", "-1", RegexOptions.IgnoreCase)
                 s = Regex.Replace(s, "\bFalse\b", "0", RegexOptions.IgnoreCase)
                 s = Regex.Replace(s, "#([^#\r\n]+)#", Function(m) "'" & CDate(m.Groups(1).Value).ToString("yyyy-MM-dd HH:mm:ss") & "'")
+                s = Regex.Replace(s, "\{([0-9A-Fa-f]{8}(?:-[0-9A-Fa-f]{4}){3}-[0-9A-Fa-f]{12})\}", Function(m) "X'" & BitConverter.ToString(New Guid(m.Groups(1).Value).ToByteArray()).Replace("-", "") & "'")
                 parts(i) = s
             Next
             Return String.Join("", parts)
@@ -376,15 +364,6 @@ Namespace Global.System.Data.OleDb
         End Sub
         Protected Overrides Function CreateDbParameter() As DbParameter
             Return New OleDbParameter()
-        End Function
-        Public Function Clone() As Object Implements ICloneable.Clone
-            Dim c As New OleDbCommand(CommandText, Connection)
-            c.CommandType = CommandType
-            c.CommandTimeout = CommandTimeout
-            For Each p As OleDbParameter In _parameters
-                c.Parameters.Add(New OleDbParameter(p.ParameterName, p.Value) With {.SourceColumn = p.SourceColumn, .SourceVersion = p.SourceVersion, .DbType = p.DbType, .Direction = p.Direction, .SourceColumnNullMapping = p.SourceColumnNullMapping})
-            Next
-            Return c
         End Function
     End Class
 
@@ -537,30 +516,6 @@ Namespace Global.System.Data.OleDb
                 MyBase.SelectCommand = value
             End Set
         End Property
-        Public Shadows Property InsertCommand() As OleDbCommand
-            Get
-                Return CType(MyBase.InsertCommand, OleDbCommand)
-            End Get
-            Set(ByVal value As OleDbCommand)
-                MyBase.InsertCommand = value
-            End Set
-        End Property
-        Public Shadows Property UpdateCommand() As OleDbCommand
-            Get
-                Return CType(MyBase.UpdateCommand, OleDbCommand)
-            End Get
-            Set(ByVal value As OleDbCommand)
-                MyBase.UpdateCommand = value
-            End Set
-        End Property
-        Public Shadows Property DeleteCommand() As OleDbCommand
-            Get
-                Return CType(MyBase.DeleteCommand, OleDbCommand)
-            End Get
-            Set(ByVal value As OleDbCommand)
-                MyBase.DeleteCommand = value
-            End Set
-        End Property
 
         Protected Overrides Sub OnRowUpdating(ByVal value As RowUpdatingEventArgs)
             RaiseEvent RowUpdating(Me, value)
@@ -581,15 +536,6 @@ Namespace Global.System.Data.OleDb
             DataAdapter = adapter
         End Sub
 
-        Public Shadows Function GetInsertCommand() As OleDbCommand
-            Return CType(MyBase.GetInsertCommand(), OleDbCommand)
-        End Function
-        Public Shadows Function GetUpdateCommand() As OleDbCommand
-            Return CType(MyBase.GetUpdateCommand(), OleDbCommand)
-        End Function
-        Public Shadows Function GetDeleteCommand() As OleDbCommand
-            Return CType(MyBase.GetDeleteCommand(), OleDbCommand)
-        End Function
 
         Protected Overrides Sub ApplyParameterInfo(ByVal parameter As DbParameter, ByVal row As DataRow, ByVal statementType As StatementType, ByVal whereClause As Boolean)
         End Sub

@@ -13,12 +13,6 @@ Namespace Global.Outlook
         olYesNo = 6
     End Enum
 
-    Public Enum OlDefaultFolders
-        olFolderCalendar = 9
-        olFolderContacts = 10
-        olFolderTasks = 13
-    End Enum
-
     <Runtime.InteropServices.ProgId("Outlook.Application")>
     Public Class OutlookApplication
         Public Function GetNamespace(ByVal type As String) As [NameSpace]
@@ -42,10 +36,6 @@ Namespace Global.Outlook
             Dim file As String = IO.Path.Combine(StorePath, entryID & ".txt")
             If Not IO.File.Exists(file) Then Throw New ArgumentException("The folder " & entryID & " could not be found.")
             Return New MAPIFolder(file)
-        End Function
-
-        Public Function GetDefaultFolder(ByVal folder As OlDefaultFolders) As MAPIFolder
-            Return GetFolderFromID(folder.ToString().Substring(8))
         End Function
 
         Public Function GetItemFromID(ByVal entryID As String) As Object
