@@ -1121,7 +1121,11 @@ Namespace Global.Infragistics.Win.UltraWinGrid
             If _table Is Nothing OrElse rowIndex >= _table.DefaultView.Count Then Return False
             Dim args As New BeforeCellUpdateEventArgs With {.Cell = Rows(rowIndex).Cells(MyBase.Columns(columnIndex).Name), .NewValue = newValue}
             RaiseEvent BeforeCellUpdate(Me, args)
-            If args.Cancel Then CancelEdit()
+            If args.Cancel Then
+                Dim editing As IDataGridViewEditingCell = TryCast(CurrentCell, IDataGridViewEditingCell)
+                If editing IsNot Nothing Then editing.EditingCellFormattedValue = CurrentCell.FormattedValue
+                CancelEdit()
+            End If
             Return args.Cancel
         End Function
 

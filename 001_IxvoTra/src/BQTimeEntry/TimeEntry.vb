@@ -106,7 +106,7 @@ Namespace BQTimeEntry
                     InsertRow(employeeID, projectID, activityID, past, past, True, True)
                 End If
                 ReturnMessage = "Time entry of " & hours.ToString("0.00") & " hours recorded for " & employeeID & " on " & projectID & "."
-                If past > 0 Then ReturnMessage &= " " & past.ToString("0.00") & " hours are past the standard hours and recorded as comp time."
+                If past > 0 Then ReturnMessage &= " " & past.ToString("0.00") & " hours are past the standard hours."
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message
