@@ -141,15 +141,7 @@ Public Class frmMain
     Public Function verifyUser(ByVal action As String) As Boolean
         If frm_PassApp Is Nothing Then Return False
         Dim newID As String = frm_PassApp.txtid.Text.Trim.ToUpper
-        If newID <> "SUPERVISOR" Then
-            Dim cmd As New OleDbCommand("SELECT COUNT(*) FROM WebUsers WHERE EmployeeID = ? AND Misc1 = ?", cnGlobal)
-            cmd.Parameters.AddWithValue("@EmployeeID", newID)
-            cmd.Parameters.AddWithValue("@Misc1", gs_ProdCode)
-            If CInt(cmd.ExecuteScalar()) = 0 Then
-                MessageBox.Show(gs_Employee_CusLabels(0) & " not marked as  VelroVio Assistant user. Login denied.", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                Return False
-            End If
-        End If
+        If Not frm_PassApp.fp_IsAssistantUser(newID) Then Return False
         Dim held As New DataTable
         Dim da As New OleDbDataAdapter("SELECT * FROM BQUsers WHERE EmployeeID = ? AND Misc1 = ? AND Misc2 = ?", cnGlobal)
         da.SelectCommand.Parameters.AddWithValue("@EmployeeID", gs_UserID.ToUpper)

@@ -139,6 +139,38 @@ Dim ff As frmMain
 	End Sub
 	
     ''' <summary>
+    ''' Whether the ID may use the Assistant; the user is told when not. Log-on at start and log-on
+    ''' again from the main window both check here.
+    ''' </summary>
+    Friend Function fp_IsAssistantUser(ByVal userID As String) As Boolean
+        Dim ln_cntRow As Integer
+        Dim count_Row As Object
+        Dim lRow As String
+        ' SUPERVISOR skips the WebUsers check. Every other ID needs a row whose Misc1 equals
+        ' the product code.
+        If userID.ToUpper <> "SUPERVISOR" Then
+            lRow = "SELECT count(*) " & _
+            "FROM WebUsers where EmployeeID=? " & _
+            "And Misc1= ?"
+            Dim cmd_count As OleDbCommand = _
+           New OleDbCommand(lRow, gDeclartion.cnGlobal)
+            ' OleDb binds ? placeholders by position, so these parameters must stay in query
+            ' order. Their names are not used for binding.
+            cmd_count.Parameters.AddWithValue("@EmployeeID", userID)
+            cmd_count.Parameters.AddWithValue("@Misc1", TimeLockRegLic.gs_ProdCode)
+            count_Row = cmd_count.ExecuteScalar()
+            ' Option Strict Off converts the scalar result to Integer here. A count of 0
+            ' denies the login.
+            ln_cntRow = count_Row
+            If ln_cntRow = 0 Then
+                MessageBox.Show(gDeclartion.gs_Employee_CusLabels(0) & " not marked as  VelroVio Assistant user. Login denied.", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Return False
+            End If
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
     ''' Full sign-in. LoginSucess becomes True only after the employee check, the credential check
     ''' and the logon record all pass.
     ''' </summary>
@@ -147,36 +179,13 @@ Dim ff As frmMain
 
 
         Dim lb_success As Integer
-        Dim ln_cntRow As Integer
-        Dim count_Row As Object
-        Dim lRow As String
         Dim lb_login As Boolean
         Try
             If txtid.Text = "" Then
                 MessageBox.Show("Invalid UserID", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
-            ' SUPERVISOR skips the WebUsers check. Every other ID needs a row whose Misc1 equals
-            ' the product code.
-            If txtid.Text.Trim.ToUpper <> "SUPERVISOR" Then
-                lRow = "SELECT count(*) " & _
-                "FROM WebUsers where EmployeeID=? " & _
-                "And Misc1= ?"
-                Dim cmd_count As OleDbCommand = _
-               New OleDbCommand(lRow, gDeclartion.cnGlobal)
-                ' OleDb binds ? placeholders by position, so these parameters must stay in query
-                ' order. Their names are not used for binding.
-                cmd_count.Parameters.AddWithValue("@EmployeeID", txtid.Text.Trim)
-                cmd_count.Parameters.AddWithValue("@Misc1", TimeLockRegLic.gs_ProdCode)
-                count_Row = cmd_count.ExecuteScalar()
-                ' Option Strict Off converts the scalar result to Integer here. A count of 0
-                ' denies the login.
-                ln_cntRow = count_Row
-                If ln_cntRow = 0 Then
-                    MessageBox.Show(gDeclartion.gs_Employee_CusLabels(0) & " not marked as  VelroVio Assistant user. Login denied.", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    Exit Sub
-                End If
-            End If
+            If Not fp_IsAssistantUser(txtid.Text.Trim) Then Exit Sub
 
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
@@ -230,9 +239,6 @@ Dim ff As frmMain
             End If
         Finally
             lb_login = Nothing
-            lRow = Nothing
-            count_Row = Nothing
-            ln_cntRow = Nothing
             lb_success = Nothing
         End Try
     End Sub
