@@ -64,12 +64,17 @@ Public Class TimeEntryTests
     End Sub
 
     <Fact>
-    Public Sub HoursPastTheStandardDayGoOnASecondRowAtTheOvertimeRate()
-        AddAppointment(#12/15/2026 4:00:00 PM#, 2, Sub() Scalar("INSERT INTO TimeEntry (TEID, EmployeeID, ProjectID, ActivityID, TEHours, ahours, TEDate) VALUES ('earlier', 'JSMITH', 'P-200', 'DESIGN', 7, 7, '2026-12-15 00:00:00')"))
-        Dim rows = GlobalModule.gf_GetDataTable(cnGlobal, "SELECT TEHours, TEOT, TECompTime, TEBillRate FROM TimeEntry WHERE TEID <> 'earlier' ORDER BY TEOT", 0, 0, 0, True).Rows
-        Assert.Equal(2, rows.Count)
-        Assert.Equal(New Object() {1.0, True, True, 150.0}, rows(0).ItemArray)
-        Assert.Equal(New Object() {1.0, False, False, 120.0}, rows(1).ItemArray)
+    Public Sub HoursPastTheStandardDayGoOnASecondRowOfCompTimeAtTheOvertimeRateAndOvertimeOnlyWithAutoOTCheck()
+        For Each autoOT In {0, -1}
+            AddAppointment(#12/15/2026 4:00:00 PM#, 2, Sub()
+                                                           Scalar("INSERT INTO TimeEntry (TEID, EmployeeID, ProjectID, ActivityID, TEHours, ahours, TEDate) VALUES ('earlier', 'JSMITH', 'P-200', 'DESIGN', 7, 7, '2026-12-15 00:00:00')")
+                                                           Scalar("UPDATE Employee SET AutoOTCheck = " & autoOT & " WHERE EmployeeID = 'JSMITH'")
+                                                       End Sub)
+            Dim rows = GlobalModule.gf_GetDataTable(cnGlobal, "SELECT TEHours, TEOT, TECompTime, TEBillRate FROM TimeEntry WHERE TEID <> 'earlier' ORDER BY TEBillRate", 0, 0, 0, True).Rows
+            Assert.Equal(2, rows.Count)
+            Assert.Equal(New Object() {1.0, False, False, 120.0}, rows(0).ItemArray)
+            Assert.Equal(New Object() {1.0, autoOT <> 0, True, 150.0}, rows(1).ItemArray)
+        Next
     End Sub
 
     <Fact>

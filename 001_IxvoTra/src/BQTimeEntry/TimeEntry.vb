@@ -94,16 +94,17 @@ Namespace BQTimeEntry
                 Dim hours As Double = GeneralTimeEntry.RedoHours(TEHours, MinimumTimeIncrement)
                 Dim past As Double = 0
                 If AllowOverTime Then past = HoursPastStandard(employeeID, hours)
+                Dim autoOT As Boolean = FirstValue(EmployeeTable, "AutoOTCheck") = "True" OrElse Val(FirstValue(EmployeeTable, "AutoOTCheck")) <> 0
                 If past <= 0 Then
-                    InsertRow(employeeID, projectID, activityID, hours, aHours, False, False)
+                    InsertRow(employeeID, projectID, activityID, hours, aHours, False, False, False)
                 ElseIf past >= hours Then
                     ' The whole entry lies past the standard: comp time, and overtime at the
                     ' overtime rates only when the employee has AutoOTCheck.
-                    Dim autoOT As Boolean = FirstValue(EmployeeTable, "AutoOTCheck") = "True" OrElse Val(FirstValue(EmployeeTable, "AutoOTCheck")) <> 0
-                    InsertRow(employeeID, projectID, activityID, hours, hours, autoOT, True)
+                    InsertRow(employeeID, projectID, activityID, hours, hours, autoOT, autoOT, True)
                 Else
-                    InsertRow(employeeID, projectID, activityID, hours - past, hours - past, False, False)
-                    InsertRow(employeeID, projectID, activityID, past, past, True, True)
+                    ' A split: the rest at the overtime rates as comp time, overtime only with AutoOTCheck.
+                    InsertRow(employeeID, projectID, activityID, hours - past, hours - past, False, False, False)
+                    InsertRow(employeeID, projectID, activityID, past, past, True, autoOT, True)
                 End If
                 ReturnMessage = "Time entry of " & hours.ToString("0.00") & " hours recorded for " & employeeID & " on " & projectID & "."
                 If past > 0 Then ReturnMessage &= " " & past.ToString("0.00") & " hours are past the standard hours."
@@ -114,15 +115,15 @@ Namespace BQTimeEntry
             End Try
         End Function
 
-        ''' <summary>One TimeEntry row; overTime takes the overtime rates.</summary>
-        Private Sub InsertRow(ByVal employeeID As String, ByVal projectID As String, ByVal activityID As String, ByVal hours As Double, ByVal actualHours As Double, ByVal overTime As Boolean, ByVal compTime As Boolean)
+        ''' <summary>One TimeEntry row; overTimeRates takes the overtime rates, overTime sets TEOT.</summary>
+        Private Sub InsertRow(ByVal employeeID As String, ByVal projectID As String, ByVal activityID As String, ByVal hours As Double, ByVal actualHours As Double, ByVal overTimeRates As Boolean, ByVal overTime As Boolean, ByVal compTime As Boolean)
             Dim billRate, costRate As Double
             Dim rates As New RatesForTimeEntry(_connection)
             rates.ProjectTable = ProjectTable
             rates.ActivityTable = ActivityTable
             rates.EmployeeTable = EmployeeTable
             rates.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = IGNORE_OTRatesFor_COMP_VAC_SICK_HOL
-            rates.IsOverTime = overTime
+            rates.IsOverTime = overTimeRates
             rates.GetRates(billRate, costRate)
 
             Dim cmd As New OleDbCommand("INSERT INTO TimeEntry(TEID,EmployeeID,ProjectID,ProjectName,ActivityID,TEHours,ahours,TEDescription,TEDate,TEBill,TEBillRate,TEcostRate," & _
