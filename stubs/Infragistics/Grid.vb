@@ -495,6 +495,9 @@ Namespace Global.Infragistics.Win.UltraWinGrid
                 Return Row.View(Column.Key)
             End Get
             Set(ByVal value As Object)
+                ' A value set from code is the cell's value: an edit still open on the cell is dropped.
+                Dim grid As DataGridView = TryCast(Row.Band.Layout.Host, DataGridView)
+                If grid IsNot Nothing AndAlso grid.IsCurrentCellInEditMode AndAlso grid.CurrentCell.RowIndex = Row.Index AndAlso grid.CurrentCell.OwningColumn.Name = Column.Key Then grid.CancelEdit()
                 Row.View.BeginEdit()
                 Row.View(Column.Key) = If(value, DBNull.Value)
                 Row.View.EndEdit()
