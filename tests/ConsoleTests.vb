@@ -16,12 +16,12 @@ Public Class ConsoleTests
     End Function
 
     ''' <summary>The cell in column of the row whose keyColumn holds key, made the current cell as a click does.</summary>
-    Private Function ClickCell(ByVal grid As DataGridView, ByVal keyColumn As String, ByVal key As String, ByVal column As String) As DataGridViewCell
+    Friend Shared Function ClickCell(ByVal grid As DataGridView, ByVal keyColumn As String, ByVal key As String, ByVal column As String) As DataGridViewCell
         grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(keyColumn).Value) = key).Cells(column)
         Return grid.CurrentCell
     End Function
 
-    Private Sub ClickTool(ByVal f As frmUserManagment, ByVal key As String)
+    Friend Shared Sub ClickTool(ByVal f As frmUserManagment, ByVal key As String)
         Run(f, "TB_ToolClick", f.TB, New ToolClickEventArgs(f.TB.Tools(key)))
     End Sub
 

@@ -55,11 +55,24 @@ Public Class LogOnTests
         frm_MainApp = Nothing
     End Sub
 
+    ''' <summary>A key typed in the console's Assistant row and applied with Update, then the console closed.</summary>
+    Private Sub RefuseKey(ByVal console As frmUserManagment)
+        ConsoleTests.ClickCell(console.grdSummary, "Codes", "AS", "License Key")
+        console.grdSummary.BeginEdit(True)
+        console.grdSummary.EditingControl.Text = "ABCD-EFGH-IJKL-MNOP"
+        ConsoleTests.ClickTool(console, "kSave")
+        console.Close()
+    End Sub
+
     <Fact>
-    Public Sub LogOnAgainIsRefusedWithoutAWebUsersRowOrASeatAndTheUserStays()
+    Public Sub LogOnAgainAfterAKeyRefusedInTheConsoleIsRefusedWithoutAWebUsersRowOrASeatAndTheUserStays()
         NewFile(2)
         gs_UserID = "SUPERVISOR"
         GlobalModule.gf_UserLog("SUPERVISOR", "LOGON")
+        Using d As New Dialogs(fill:=Sub(f) f.BeginInvoke(New Action(Sub() RefuseKey(CType(f, frmUserManagment)))))
+            Run(New frmMain, "Link_Clicked", New LinkLabel With {.Tag = "Users"}, Nothing)
+            Assert.True(d.Shown("Invalid Licence Key"))
+        End Using
         Assert.True(LogOn("MJONES", "mjones", True).Shown("not marked as  VelroVio Assistant user"))
         Assert.Equal("SUPERVISOR", gs_UserID)
         Scalar("INSERT INTO BQUsers (UserID, EmployeeID, Misc1, Misc2) VALUES ('u1', 'MJONES', 'AS09E', 'PC1'), ('u2', 'JSMITH', 'AS09E', 'PC2')")
@@ -69,7 +82,7 @@ Public Class LogOnTests
         Scalar("DELETE FROM BQUsers WHERE Misc2 LIKE 'PC%'")
         LogOn("JSMITH", "john", True)
         Assert.Equal("JSMITH", gs_UserID)
-        Assert.Equal("JSMITH", Scalar("SELECT EmployeeID FROM BQUsers"))
+        Assert.Equal("JSMITH AS09E", Scalar("SELECT EmployeeID || ' ' || Misc1 FROM BQUsers"))
         frm_MainApp = Nothing
     End Sub
 

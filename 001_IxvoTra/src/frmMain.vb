@@ -249,8 +249,11 @@ Public Class frmMain
                 End If
                 gp_GetUpdates()
             Case "Users"
+                ' The console checks each product's key through the shared licence values; the program keeps its own.
+                Dim prodCode As String = gs_ProdCode, prodName As String = gs_ProdName, prodFlavor As String = gs_ProdFlavor, paidUsers As Integer = gvi_NumOfPaidUsers
                 Dim console As New frmUserManagment
                 console.DisplayDialog(gs_ConnectString, "09", gs_Provider, "AS", gsHelpFilePath)
+                gs_ProdCode = prodCode : gs_ProdName = prodName : gs_ProdFlavor = prodFlavor : gvi_NumOfPaidUsers = paidUsers
         End Select
     End Sub
 End Class
