@@ -22,6 +22,11 @@ Public Class GroupTests
         Dim g = OpenGroup("ENG")
         Assert.Equal(1, g.gridGrouped.Rows.Count)
         Assert.Equal(2, g.gridUnGrouped.Rows.Count)
+        ' Tab on the last cell of the last row goes on to Add.
+        Dim view As DataGridView = g.gridUnGrouped
+        view.CurrentCell = view.Rows(1).Cells(view.Columns.Cast(Of DataGridViewColumn)().Last(Function(c) c.Visible).Index)
+        Run(g, "gridUnGrouped_KeyDown", view, New KeyEventArgs(Keys.Tab))
+        Assert.Same(g.cmdAdd, g.ActiveControl)
         g.gridUnGrouped.Rows(0).Selected = True
         Run(g, "cmdAdd_Click", g, EventArgs.Empty)
         Assert.Equal(2L, Members("ENG"))

@@ -275,6 +275,7 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Public ReadOnly SortedColumns As New List(Of UltraGridColumn)
         Public ColHeadersVisible As Boolean = True
         Friend ReadOnly Filters As New ColumnFiltersCollection(Me)
+        Friend ReadOnly RowObjects As New Dictionary(Of Integer, UltraGridRow)
         Friend Sub New(ByVal layout As UltraGridLayout)
             Me.Layout = layout
         End Sub
@@ -578,13 +579,6 @@ Namespace Global.Infragistics.Win.UltraWinGrid
                 Case Else : Return If(Index > 0, rows(Index - 1), Nothing)
             End Select
         End Function
-        Public Overrides Function Equals(ByVal obj As Object) As Boolean
-            Dim other As UltraGridRow = TryCast(obj, UltraGridRow)
-            Return other IsNot Nothing AndAlso other.Band Is Band AndAlso other.Index = Index
-        End Function
-        Public Overrides Function GetHashCode() As Integer
-            Return Index
-        End Function
     End Class
 
     ''' <summary>Child rows: the program binds flat tables, so there are none.</summary>
@@ -614,7 +608,13 @@ Namespace Global.Infragistics.Win.UltraWinGrid
         Default Public ReadOnly Property Item(ByVal index As Integer) As UltraGridRow
             Get
                 If index < 0 OrElse index >= Count Then Throw New ArgumentOutOfRangeException("index")
-                Return New UltraGridRow(band, index)
+                ' The same object for a row while it stands at this index, so that rows compare with Is.
+                Dim row As UltraGridRow = Nothing
+                If Not band.RowObjects.TryGetValue(index, row) OrElse row.View.Row IsNot band.Layout.Host.Table.DefaultView(index).Row Then
+                    row = New UltraGridRow(band, index)
+                    band.RowObjects(index) = row
+                End If
+                Return row
             End Get
         End Property
         Public ReadOnly Property All() As Object()
