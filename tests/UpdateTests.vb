@@ -6,18 +6,20 @@ Public Class UpdateTests
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "updates-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(folder)
         IO.File.WriteAllText(IO.Path.Combine(folder, "AssistantUpdate.exe"), "")
-        Dim lines As New List(Of String)
-        For Each value As String In New String() {"99", "0", "99", "updates/AssistantUpdate.exe", "0", "2026-12-01", "99.0.99", "0", "changes.txt", "Faster sync", "New reports", "Fixes"}
-            lines.Add("")
-            lines.Add(value)
+        For Each version As String() In New String()() {New String() {"99", "0", "99"}, New String() {"1", "1", "0"}}
+            Dim lines As New List(Of String)
+            For Each value As String In version.Concat(New String() {"updates/AssistantUpdate.exe", "0", "2026-12-01", "99.0.99", "0", "changes.txt", "Faster sync", "New reports", "Fixes"})
+                lines.Add("")
+                lines.Add(value)
+            Next
+            IO.File.WriteAllText(IO.Path.Combine(folder, "Assistant2009Updates.txt"), String.Join(vbCr, lines.ToArray()))
+            gDeclartion.gs_AutoUpdateFolder = folder
+            GlobalModule.gp_GetUpdates(True)
+            Dim shown = Application.OpenForms.OfType(Of frmUpdate)().Single()
+            Assert.Equal("changes.txt", shown.lblLink.Tag)
+            Assert.Contains("Faster sync", shown.txtMessage.Text)
+            shown.Close()
         Next
-        IO.File.WriteAllText(IO.Path.Combine(folder, "Assistant2009Updates.txt"), String.Join(vbCr, lines.ToArray()))
-        gDeclartion.gs_AutoUpdateFolder = folder
-        GlobalModule.gp_GetUpdates(True)
-        Dim shown = Application.OpenForms.OfType(Of frmUpdate)().Single()
-        Assert.Equal("changes.txt", shown.lblLink.Tag)
-        Assert.Contains("Faster sync", shown.txtMessage.Text)
-        shown.Close()
     End Sub
 
     ''' <summary>The host the report was sent to, and the report.</summary>

@@ -136,9 +136,9 @@ Module DeclareRegistry
         If ColFSize = "" Then
             ColFSize = Trim(gf_GetSettings(frmname, "FSZ"))
         End If
-        ' The style is only looked up when a font name or size was found. Its text must match
+        ' The style is only looked up when a font name and size were found. Its text must match
         ' "Bold Italic", "Bold" or "Italic" exactly, and any other text gives a regular font.
-        If colfname <> "" Or ColFSize <> "" Then
+        If colfname <> "" And ColFSize <> "" Then
             ColFStyle = Trim(CStr(gf_GetRegistryPrefs(frmname, "FST")))
             If ColFStyle <> "" Then
                 Select Case ColFStyle
@@ -354,6 +354,7 @@ gp_GetPreferences_errhandler:
                 gf_RegistryRetrieveItem = ""
             Else
                 Dim retval As String = CStr(objRegKey.GetValue(value, ""))
+                objRegKey.Close()
                 gf_RegistryRetrieveItem = retval
             End If
 

@@ -276,7 +276,7 @@ Partial Module GlobalModule
             vl_drTimer = Nothing
         Catch ex As Exception
             strErrMsg = ex.Message & vbCrLf & "(" & ex.StackTrace & ")" & vbCrLf
-            gf_setSecuritySettings = 1
+            vl_id = 1
         Finally
             If Not vl_drMessage Is Nothing Then
                 vl_drMessage.Close()
@@ -374,6 +374,7 @@ Partial Module GlobalModule
             If Not adoCommand Is Nothing Then
                 adoCommand = Nothing
             End If
+            If Not adoConn Is Nothing Then adoConn.Close()
         End Try
     End Function
 

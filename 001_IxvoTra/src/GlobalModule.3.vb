@@ -292,6 +292,7 @@ ERRTable:
                 Else
                     gDeclartion.gs_ConnectString = "Provider=SQLOLEDB;Data Source=" & gDeclartion.gs_ServerName & ";Initial Catalog=" & gDeclartion.gs_InitialCatalog & ";User ID=VelroVioSQL;Password=" & gDeclartion.gs_DBPassword
                 End If
+                cnOpen.Close()
                 GoTo Lp1
             Else
                 objfrmDLg.Label1.Text = "Please enter password for VelroVioSQL User"
@@ -319,8 +320,7 @@ ERRTable:
                 If cnOpen.State = ConnectionState.Open Then
                     cnOpen.Close()
                 End If
-                gf_CheckVersion4SQL = -1
-                Exit Function
+                GoTo Lp1
             End If
         Else
             ' Other errors return 0. Missing-table (-2147217865) and 3024 end silently; the rest
@@ -523,7 +523,7 @@ TryAgain:
                 Dim ostreamw As StreamWriter
                 ' The password file sits beside the data file with the last three characters
                 ' swapped, e.g. "C:\Data\Co.mdb" gives "C:\Data\Co.PWD".
-                strNewFileName = Left(filetocheck, Len(filetocheck) - 3) & "PWD"
+                strNewFileName = Left(gDeclartion.gs_TempDBDir, Len(gDeclartion.gs_TempDBDir) - 3) & "PWD"
                 ' From here on, failures writing the password file or updating settings are
                 ' ignored.
                 On Error Resume Next
@@ -532,11 +532,14 @@ TryAgain:
                 ostreamw.WriteLine(tempEncPassword)
                 ostreamw.Close()
 
+                stroldFilename = gDeclartion.gs_DBPwd  'old password
                 filetocheck = Replace(filetocheck, stroldFilename, tempPassword)
                 stroldFilename = tempPassword  'set new password 
                 gDeclartion.gs_ConnectString = filetocheck
                 gDeclartion.gs_DBPwd = tempPassword
                 gDeclartion.gs_ConnectString = filetocheck
+                gf_checkversion2 = gf_checkversion2(filetocheck)  'open again with the new password
+                Resume Lp1
             Else
 
                 Resume Lp1

@@ -48,6 +48,7 @@ Partial Module GlobalModule
             .Override.RowSelectorAppearance.BackColor = Color.Beige
             .Override.RowSelectorAppearance.BackColor2 = SystemColors.ControlDark
             .Override.RowSelectorAppearance.BackGradientStyle = GradientStyle.Horizontal
+            If AutoFitColumns Then .AutoFitStyle = AutoFitStyle.ResizeAllColumns
         End With
 
         If DoResize Then
@@ -482,7 +483,7 @@ PosFound:
             For i = 0 To gridName.Rows.Count - 1
                 iLastSelectedRow = gridName.Rows(i).Index
                 If strCompareCriteria.ToUpper = gridName.Rows(i).Cells(SearchField1).Value.ToUpper Then
-                    ugr = gridName.Rows.GetRowAtVisibleIndex(iLastSelectedRow)
+                    ugr = gridName.Rows(i)
                     gridName.DisplayLayout.RowScrollRegions(0).ScrollRowIntoView(ugr)
                     gridName.ActiveRow = ugr
                     gridName.Select()

@@ -78,7 +78,7 @@ Partial Module GlobalModule
                 End If
 
                 If AutoFitColumns = True Then
-                    .DisplayLayout.AutoFitStyle = True
+                    .DisplayLayout.AutoFitStyle = AutoFitStyle.ResizeAllColumns
                 End If
                 .UseFlatMode = True
             End With

@@ -269,7 +269,7 @@ Partial Module GlobalModule
                 UpdatePresente = True
 
             Else
-                sDoc = gf_GetWebDoc("http://www.updates.example/UserService/Assistant2009Updates.txt")   'get web doc 
+                sDoc = gf_GetWebDoc("https://www.updates.example/UserService/Assistant2009Updates.txt")   'get web doc 
                 Dim mysw As New StreamWriter(gs_AutoUpdateFolder & "\Assistant2009Updates.txt")               'save to local folder
                 mysw.Write(sDoc)
                 mysw.Close()
@@ -277,7 +277,7 @@ Partial Module GlobalModule
             End If
 
         Else
-            sDoc = gf_GetWebDoc("http://www.updates.example/UserService/Assistant2009Updates.txt")
+            sDoc = gf_GetWebDoc("https://www.updates.example/UserService/Assistant2009Updates.txt")
             UpdatePresente = False
         End If
 
@@ -305,7 +305,7 @@ Partial Module GlobalModule
             nMinorVers = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileMinorPart  '0.x.0
             nBuildVers = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileBuildPart  '0.0.x
 
-            If CInt(sVersion) >= CInt(nMajorVers) And CInt(sMinorVers) >= CInt(nMinorVers) And CInt(sBuildVers) > CInt(nBuildVers) Then
+            If New Version(CInt(sVersion), CInt(sMinorVers), CInt(sBuildVers)) > New Version(CInt(nMajorVers), CInt(nMinorVers), CInt(nBuildVers)) Then
 
                 If sMessage <> "1" Then  'not just message, new update version
                     sDoc = ""
@@ -320,7 +320,7 @@ Partial Module GlobalModule
                                 gf_SaveRegSetting("AS100", "GENERAL", "RunUpdate", "1")
                                 MessageBox.Show("Download from Network completed successfully!", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             End If
-                        Else
+                        ElseIf sDownloadLink.StartsWith("https://", StringComparison.OrdinalIgnoreCase) Then
                             sDoc = gf_GetWebDoc(sDownloadLink, False, "", 0, "", "", "", True) 'show progress bar and download to local folder
                         End If
                         Exit Sub
@@ -361,7 +361,7 @@ Partial Module GlobalModule
                 Exit Sub
             Else
                 If UpdatePresente = True Then
-                    sDoc = gf_GetWebDoc("http://www.updates.example/UserService/Assistant2009Updates.txt")
+                    sDoc = gf_GetWebDoc("https://www.updates.example/UserService/Assistant2009Updates.txt")
                     UpdatePresente = False
                 Else
                     Exit While
@@ -437,6 +437,8 @@ Partial Module GlobalModule
                     Application.DoEvents()
                     If gb_CancelPressed = True Then
                         gb_CancelPressed = False
+                        swrite.Close()
+                        File.Delete(swrite.Name)
                         GoTo CloseDownload
                     End If
 
@@ -471,8 +473,10 @@ CloseDownload:
 
 
         Catch ex As Exception
-
+            If swrite IsNot Nothing Then swrite.Close() : File.Delete(swrite.Name)
         Finally
+            If respStream IsNot Nothing Then respStream.Close()
+            If msg IsNot Nothing Then msg.Close()
             sHTML = Nothing
             hreq = Nothing
             oresp = Nothing

@@ -197,6 +197,7 @@ Partial Module GlobalModule
                 Return False
             End If
 
+            li_RegKey.Close()
             Return True
         Catch ex As Exception
 

@@ -40,11 +40,11 @@ Partial Module GlobalModule
             gp_WritetoReg("software\BRINOMEX\AS100", "FirstLoad", "1")
         End If
 
+        If objSplash Is Nothing Then
+            objSplash = New frmsplash()
+        End If
         If gs_checksplash Then 'ok do splash
 
-            If objSplash Is Nothing Then
-                objSplash = New frmsplash()
-            End If
             objSplash.Show()
             objSplash.pbar.Value = 10
             objSplash.Refresh()

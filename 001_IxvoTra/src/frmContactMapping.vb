@@ -607,7 +607,7 @@ Public Class frmContactMapping
 
                 sSection = "Software\BRINOMEX\AS100\ContactSettings"
                 sKey = "cmbCliPhoneResource"
-                sAppName = "Home"
+                sAppName = "Business Phone"
                 gp_WritetoReg(sSection, sKey, sAppName)
 
                 sSection = "Software\BRINOMEX\AS100\ContactSettings"

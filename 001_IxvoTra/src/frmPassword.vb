@@ -257,8 +257,11 @@ Dim ff As frmMain
             If gDeclartion.frm_MainApp.rbsql.Checked = True Then
                 Label1.Text = vbTab & gDeclartion.frm_MainApp.cmbDatabase.Text
             ElseIf gDeclartion.frm_MainApp.rbAccess.Checked = True Then
-                If gDeclartion.frm_MainApp.txtDataPath.Text <> "" Then
-                    Label1.Text = gDeclartion.frm_MainApp.txtDataPath.Text.Substring(0, 17) & ".." & gDeclartion.frm_MainApp.txtDataPath.Text.Substring(gDeclartion.gs_DBDir.LastIndexOfAny("\/".ToCharArray))
+                Dim dataPath As String = gDeclartion.frm_MainApp.txtDataPath.Text
+                If dataPath.Length > 50 Then
+                    Label1.Text = dataPath.Substring(0, 17) & ".." & dataPath.Substring(dataPath.LastIndexOfAny("\/".ToCharArray))
+                ElseIf dataPath <> "" Then
+                    Label1.Text = dataPath
                 End If
             End If
 

@@ -192,6 +192,7 @@ Public Class frmSyncPrompt
 
 
         Catch ex As Exception
+            SyncButton.Enabled = True
             gp_ExceptionHandler(ex, False, "SyncButton", True)
         End Try
 
@@ -549,8 +550,8 @@ Public Class frmSyncPrompt
 
 
     Private Sub txt_PerComplete_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt_PerComplete.KeyPress
-        If Char.IsLetter("a"c) Then
-            e.Handled = False
+        If Char.IsLetter(e.KeyChar) Then
+            e.Handled = True
         End If
     End Sub
 

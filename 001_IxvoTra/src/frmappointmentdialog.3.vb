@@ -214,7 +214,7 @@ Partial Public Class frmappointmentdialog
         Return sqlstring
 
 L1:
-        If Not xRead.IsClosed Then xRead.Close()
+        If xRead IsNot Nothing AndAlso Not xRead.IsClosed Then xRead.Close()
         xcmd = Nothing
         ' On error the function returns its own unassigned value. Callers test it with Trim, which
         ' treats that value as an empty string, meaning no restriction.
@@ -285,12 +285,12 @@ L1:
         Try
 
             fs_Select(1) = "SELECT ActivityID, ActivityDescription, Billable As ActivityBillable "
-            fs_From(1) = "FROM Activity INNER JOIN EmployeeControl ON Activity.ActivityID = EmployeeControl.ControlID"
+            fs_From(1) = "FROM Activity "
             fs_Where(1) = "WHERE isInActive = 0 or isInActive Is NULL AND EmployeeID='" & gf_CleanString(gs_loggedUser) & "'"
 
 
             fs_Select(2) = "SELECT ProjectID, ProjectName, ClientID, AutoApproveTE "
-            fs_From(2) = "FROM Project INNER JOIN EmployeeControl ON Project.ProjectID = EmployeeControl.ControlID"
+            fs_From(2) = "FROM Project "
 
             da2 = New OleDb.OleDbDataAdapter
             With dacommand
@@ -357,8 +357,9 @@ L1:
 
                         sqlstring = fs_Select(2) + fs_From(2) & " WHERE " & fs_WhereB(2) & " AND (ProjectStatus='Active' or ProjectStatus is null) " & fs_Orderby(2)
 
+                    Else
+                        sqlstring = fs_Select(2) + fs_From(2) & " WHERE (ProjectStatus='Active' or ProjectStatus is null);"
                     End If
-                    sqlstring = fs_Select(2) + fs_From(2) & " WHERE (ProjectStatus='Active' or ProjectStatus is null);"
                 End If
 
             Else
@@ -394,7 +395,7 @@ L1:
 
             ElseIf fiUDRIUrTEs = 0 And gi_TimeEntrySec(18) = 1 Then 'if subsentry is 0 it means that this employeeid is not in the user's table but has managersubs is TRUE 
 
-                sqlstring = "SELECT EmployeeID, EmpLName, EmpFName,IsSub FROM Employee WHERE (Status='Active' or Status is null) AND EmployeeID=? OR EmpManager=? ORDER BY EmployeeID"
+                sqlstring = "SELECT EmployeeID, EmpLName, EmpFName,IsSub FROM Employee WHERE (Status='Active' or Status is null) AND (EmployeeID=? OR EmpManager=?) ORDER BY EmployeeID"
             Else 'this means that subsent is good but this person might not be a manager subs 
 
                 sqlstring = "SELECT EmployeeID, EmpLName, EmpFName,IsSub FROM Employee WHERE (Status='Active' or Status is null) AND EmployeeID=? ORDER BY EmployeeID"

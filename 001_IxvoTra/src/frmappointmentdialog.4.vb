@@ -49,7 +49,7 @@ Partial Public Class frmappointmentdialog
         Dim intExtraWork As Short
         Dim intIsSub As Integer
         Dim strEntryType As String
-        Dim strWeekStartDay As String
+        Dim strWeekStartDay As String = CStr(FirstDayOfWeek.Sunday)
         Dim day As Date
         Dim DayDiff As Short
         Dim singStandDayHours As Single
@@ -234,10 +234,10 @@ Partial Public Class frmappointmentdialog
 
                 If gs_DataProvider.ToUpper = "SQL" Then
                     strSQL = "SELECT SUM(TimeEntry.aHours) FROM TimeEntry WHERE EmployeeID = ?"
-                    strSQL = strSQL & " AND TimeEntry.TEDate = '" & day.ToShortDateString & "';"
+                    strSQL = strSQL & " AND TimeEntry.TEDate = '" & MakeUSDATE(day) & "';"
                 Else
                     strSQL = "SELECT SUM(TimeEntry.aHours) FROM TimeEntry WHERE EmployeeID = ?"
-                    strSQL = strSQL & " AND TimeEntry.TEDate = #" & day.ToShortDateString & "#;"
+                    strSQL = strSQL & " AND TimeEntry.TEDate = #" & MakeUSDATE(day) & "#;"
                 End If
 
                 cmd.CommandText = strSQL
@@ -254,7 +254,7 @@ Partial Public Class frmappointmentdialog
                 ' The day total counts every TimeEntry of this employee on that date. If it
                 ' already meets the daily standard, the whole duration becomes comp time on a
                 ' single row (blnAdd1).
-                If singDayTotSoFar >= singStandDayHours Then
+                If singStandDayHours > 0 And singDayTotSoFar >= singStandDayHours Then
                     singCompHours = ff_RedoHours(gi_duration)
                     singTEHour_Grid = singCompHours
                     intOverTime = -1
@@ -263,12 +263,12 @@ Partial Public Class frmappointmentdialog
                     blnNormalEntry = False
                     intCompTime = -1
                     singOTHours = singStandDayHours
-                ElseIf singDayTotSoFar < singStandDayHours Then
+                Else
                     ' Example with StandardDayHours 8 and 6 hours already logged that day:
                     ' entering 3 hours splits the entry, and the first row gets 8 - 6 = 2 hours.
-                    If singDayTotSoFar + gi_duration > singStandDayHours Then
+                    If singStandDayHours > 0 And singDayTotSoFar + gi_duration > singStandDayHours Then
                         singTEHour_Grid = ff_RedoHours(singStandDayHours - singDayTotSoFar)
-                        singCompHours = ff_RedoHours(Math.Abs(singStandDayHours - singDayTotSoFar) - gi_duration)
+                        singCompHours = ff_RedoHours(gi_duration - Math.Abs(singStandDayHours - singDayTotSoFar))
                         intOverTime = -1
                         blnAdd1 = False
                         blnOT = True
@@ -433,7 +433,7 @@ Partial Public Class frmappointmentdialog
                         If fd_ProjectConAmt = "" Then
                             fd_ProjectConAmt = "0"
                         End If
-                        fd_TotalLaborCostAmtWOExtra = f_dsCombos.Tables("Project1").Rows(0).Item("calc_TotLaborCostWOExtra")
+                        fd_TotalLaborCostAmtWOExtra = f_dsCombos.Tables("Project1").Rows(0).Item("calc_TotLaborCostWOExtra") & ""
                         If fd_TotalLaborCostAmtWOExtra = "" Then
                             fd_TotalLaborCostAmtWOExtra = "0"
                         End If
@@ -441,7 +441,7 @@ Partial Public Class frmappointmentdialog
                         If fd_TotalExtraLaborCostAmt = "" Then
                             fd_TotalExtraLaborCostAmt = "0"
                         End If
-                        fd_TotalLaborCostAmt = f_dsCombos.Tables("Project1").Rows(0).Item("calc_TotalLaborCostAmt") & """"
+                        fd_TotalLaborCostAmt = f_dsCombos.Tables("Project1").Rows(0).Item("calc_TotalLaborCostAmt") & ""
                         If fd_TotalLaborCostAmt = "" Then
                             fd_TotalLaborCostAmt = "0"
                         End If
@@ -519,9 +519,11 @@ Partial Public Class frmappointmentdialog
                                 fd_ExtraWorkHrs = CDbl(varTimeEntryHours) - dblAvailableHours
                                 varTimeEntryHours = dblAvailableHours
                             End If
+                            dblBillAmt = CDbl(varTimeEntryHours) * CDbl(fs_BillRate) * CDbl(1.0 + ((fd_Tax1_Rate + fd_Tax2_Rate + fd_Tax3_Rate) / 100))
                         Else
                             dblBillAmt = 0
                         End If
+                        dblCost = CDbl(varTimeEntryHours) * CDbl(fs_CostRate)
                         ' Pass 0 adds the fitted hours to both the labor cost and labor bill
                         ' totals. Pass 1 adds the extra hours to cost only, since they are not
                         ' billed.
@@ -591,6 +593,7 @@ Partial Public Class frmappointmentdialog
                                 strExtWork = "0"
                             End If
                             fd_Amtbillable = CDbl(fd_TotalLaborBillAmt) + CDbl(strExtWork)
+                        End If
                             strUpdateSQL = String.Empty
                             ' Totals are cast with CDec before being concatenated into the
                             ' statement; only ProjectID goes in as a parameter.
@@ -613,7 +616,6 @@ Partial Public Class frmappointmentdialog
                                 MsgBox("Update Failed.", MsgBoxStyle.Critical, "Update")
                             End If
 
-                        End If
                     End If
 
                 End If

@@ -183,7 +183,7 @@ Partial Public Class frmappointmentdialog
                 ' overridden by the activity rates.
                 If f_dsCombos.Tables("FS").Rows.Count = 0 Then
 
-                    If f_dsCombos.Tables("EmployeecHECK").Rows.Count > 0 And OT <> "-1" Then
+                    If f_dsCombos.Tables("EmployeecHECK").Rows.Count > 0 Then
                         'Changes on 05/14/2008 for OT Activity/Employee Setting
                         'Store the OT Rates
                         If OT = -1 And gDeclartion.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = False Then
@@ -367,7 +367,7 @@ Partial Public Class frmappointmentdialog
                                 ' EmpBillRate is always the base for the overtime bill rate.
                                 If fs_checkbillrate = "" Or fs_checkbillrate = "0" Then
 
-                                    fs_checkbillrate = .Rows(0)("EmpBillRate")
+                                    fs_checkbillrate = f_dsCombos.Tables("EmployeecHECK").Rows(0)("EmpBillRate")
 
                                 End If
                                 fs_BillRate = CDbl(fs_checkbillrate) * CDbl(.Rows(0)("FSOTMulti"))
@@ -386,9 +386,9 @@ Partial Public Class frmappointmentdialog
                                 ' bill rate, otherwise e.g. 40 × 2.5 = 100 from the cost rate;
                                 ' with neither set, the bill rate is left unchanged.
                                 If fs_FSMarkUp <> "" Then
-                                    fs_BillRate = CDbl(.Rows(0)("EmpBillRate")) * CDbl(.Rows(0)("FSBRMarkup"))
+                                    fs_BillRate = CDbl(f_dsCombos.Tables("EmployeecHECK").Rows(0)("EmpBillRate")) * CDbl(.Rows(0)("FSBRMarkup"))
                                 ElseIf fs_DirectMulti <> "" Then
-                                    fs_BillRate = CDbl(.Rows(0)("EmpCostRate")) * CDbl(.Rows(0)("FSDirectMulti"))
+                                    fs_BillRate = CDbl(f_dsCombos.Tables("EmployeecHECK").Rows(0)("EmpCostRate")) * CDbl(.Rows(0)("FSDirectMulti"))
                                 End If
                                 'Costrate on the FeeSchedule Details Screen is an Direct Override for the Costrate on the
                                 'FeeSchedule Details Screen. Currently this field is disabled.
@@ -404,7 +404,7 @@ Partial Public Class frmappointmentdialog
 
 
         Catch exp As Exception
-
+            Throw
         Finally
             ef_dbAccess = Nothing
             fs_sql = Nothing
@@ -455,7 +455,7 @@ Partial Public Class frmappointmentdialog
             ' as 8.
             Value = Format(Value, "####0.00")
 
-            numintervals = Int(Value / gDeclartion.fdbl_TimeIncr)
+            numintervals = Int(Math.Round(Value / gDeclartion.fdbl_TimeIncr, 6))
 
             div1 = Str(100 * gDeclartion.fdbl_TimeIncr)
 

@@ -26,7 +26,7 @@ Partial Public Class frmappointmentdialog
         Try
             'Activites
             fs_Select(1) = "SELECT ActivityID, ActivityDescription, Billable As ActivityBillable "
-            fs_From(1) = "FROM Activity INNER JOIN ProjectControl ON Activity.ActivityID = ProjectControl.ControlID"
+            fs_From(1) = "FROM Activity "
             fs_Where(1) = "WHERE isInActive = 0 or isInActive Is NULL "
 
             'Employees
@@ -206,15 +206,15 @@ Partial Public Class frmappointmentdialog
             'TimeEntries
             If gi_TimeEntrySec(12) = 0 Then
                 ' DateDiff is positive only for dates before today. With a limit of 30, a start
-                ' date 31 days back is rejected and any future date passes.
+                ' date 31 days back is rejected; the end date is held to the forward limit.
                 If DateDiff(DateInterval.Day, CDate(dtpStartTime.Text), Now) > fi_TEDateLimit Then
                     MessageBox.Show("You can not use a date older than " & fi_TEDateLimit & " days", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
 
                 'Time entry forward days limit
-                If DateDiff(DateInterval.Day, CDate(dtpEndTime.Text), Now) > fi_TEDateLimitForward Then
-                    MessageBox.Show("You can not use a date older than " & fi_TEDateLimitForward & " days", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If DateDiff(DateInterval.Day, Now, CDate(dtpEndTime.Text)) > fi_TEDateLimitForward Then
+                    MessageBox.Show("You can not use a date more than " & fi_TEDateLimitForward & " days ahead", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
             End If
@@ -287,6 +287,7 @@ Partial Public Class frmappointmentdialog
                 objStreamWriter.Close()
                 LoadMemData()
             Catch Excp As Exception
+                If objStreamWriter IsNot Nothing Then objStreamWriter.Close()
                 ' An index-out-of-range error from the scan is dropped without a message, and
                 ' saving continues below. A missing Hotlist.dat also lands here: its message is
                 ' shown, and the time entry is still saved.

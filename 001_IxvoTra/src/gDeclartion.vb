@@ -123,8 +123,8 @@ Module gDeclartion
     ''' </summary>
     Declare Function CopyFile Lib "kernel32" Alias "CopyFileA" (ByVal lpExistingFileName As String, _
     ByVal lpNewFileName As String, _
-    ByVal bFailIfExists As Long) _
-    As Long
+    ByVal bFailIfExists As Integer) _
+    As Integer
 
     ''' <summary>
     ''' VB array bounds are upper indexes, so each of these holds five elements, 0 to 4.

@@ -140,7 +140,7 @@ Namespace BQEmployeeProjectData
 
         Public ReadOnly Property GetEmployeeProjectData() As DataTable
             Get
-                ' Each read queries the database again and replaces the adapter field.
+                ' Each read queries the database again and replaces the adapter and its command builder.
                 _getEmployeeProjectData()
                 Return _dt_EmployeeProjectData
             End Get
@@ -148,6 +148,7 @@ Namespace BQEmployeeProjectData
 
         Private Function _getEmployeeProjectData() As DataTable
             _da_EmployeeProjectData = New OleDb.OleDbDataAdapter(_GetEmployeeProjectDataQuery, _Connection)
+            _cb_Transaction = New OleDb.OleDbCommandBuilder(_da_EmployeeProjectData)
             ' The parameter is added only for the filtered query; the unfiltered one has no
             ' placeholder.
             If _GetEmployeeProjectDataQuery.EndsWith("?") Then
@@ -192,7 +193,7 @@ Namespace BQEmployeeProjectData
                 _dt_EmployeeProjectData = GetEmployeeProjectData
             End If
 
-            Dim EmployeeProjectDataRows() As DataRow = _dt_EmployeeProjectData.Select("ProjectID='" & _ProjectID & "' AND EmployeeID='" & _EmployeeID & "' AND ID='" & ID & "'")
+            Dim EmployeeProjectDataRows() As DataRow = _dt_EmployeeProjectData.Select("ProjectID='" & _ProjectID.Replace("'", "''") & "' AND EmployeeID='" & _EmployeeID.Replace("'", "''") & "' AND ID='" & ID.Replace("'", "''") & "'")
 
             If EmployeeProjectDataRows.Length = 0 Then
                 Return True
@@ -207,8 +208,8 @@ Namespace BQEmployeeProjectData
 #Region "Public Methods"
 
         Public Function InsertRecord() As Boolean
-            ' Collects outcomes: "3" after a saved row, "1" for a duplicate activity, "2" appended
-            ' for a duplicate expense, "" when neither ID was given.
+            ' Collects outcomes: "3" for each saved row, "1" for a duplicate activity, "2" for a
+            ' duplicate expense, "" when neither ID was given.
             Dim Result As String = String.Empty
 
             ' An empty project or employee fails here; the values must not be Nothing.
@@ -260,15 +261,15 @@ Namespace BQEmployeeProjectData
                         drNewLine.Item("ID") = _ExpenseID
                         _dt_EmployeeProjectData.Rows.Add(drNewLine)
                         _da_EmployeeProjectData.Update(_dt_EmployeeProjectData)
-                        Result = "3"
+                        Result &= "3"
                     Else
                         Result &= "2"
                     End If
                 End If
 
-                ' Only all-duplicate codes fail; a code containing a save counts as success, e.g.
-                ' "32" when the activity was saved and the expense was a duplicate.
-                If Result = "1" Or Result = "2" Or Result = "12" Then
+                ' Any duplicate fails, e.g. "32" when the activity was saved and the expense was a
+                ' duplicate.
+                If Result.Contains("1") Or Result.Contains("2") Then
                     _RtnMessage = "Some of the entries were not successfully saved as they would create duplicate entries."
                     Return False
                 ElseIf Result = "" Then
@@ -280,8 +281,7 @@ Namespace BQEmployeeProjectData
                 End If
 
             Catch ex As Exception
-                ' The message is left unchanged, so ConfirmationMessage may still show an earlier
-                ' text.
+                _RtnMessage = ex.Message
                 Return False
             End Try
         End Function
@@ -377,6 +377,7 @@ Namespace BQEmployeeProjectData
                 ' True means Update did not throw, even when no row was edited.
                 Return True
             Catch ex As Exception
+                _RtnMessage = ex.Message
                 Return False
             End Try
         End Function
@@ -386,8 +387,8 @@ Namespace BQEmployeeProjectData
         ''' with no matching row the function returns 0.
         ''' </summary>
         Public Function GetUnits(ByVal ID As String) As Double
-            If CheckForDuplicateRecord(ID) = False Then
-                Dim EmployeeProjectDataRows() As DataRow = _dt_EmployeeProjectData.Select("ProjectID='" & _ProjectID & "' AND EmployeeID='" & _EmployeeID & "' AND ID='" & ID & "'")
+            If CheckForDuplicateRecord(ID) = False AndAlso _ProjectID IsNot Nothing AndAlso _EmployeeID IsNot Nothing Then
+                Dim EmployeeProjectDataRows() As DataRow = _dt_EmployeeProjectData.Select("ProjectID='" & _ProjectID.Replace("'", "''") & "' AND EmployeeID='" & _EmployeeID.Replace("'", "''") & "' AND ID='" & ID.Replace("'", "''") & "'")
                 _EUnits = CDbl(EmployeeProjectDataRows(0)("Units"))
                 _AUnits = CDbl(EmployeeProjectDataRows(0)("Units"))
                 Return CDbl(EmployeeProjectDataRows(0)("Units"))

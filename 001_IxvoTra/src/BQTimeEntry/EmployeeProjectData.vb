@@ -153,6 +153,7 @@ Namespace BQTimeEntry
         'clears the datatable before filling it again
         Private Function _getEmployeeProjectData() As DataTable
             _da_EmployeeProjectData = New OleDbDataAdapter(_GetEmployeeProjectDataQuery, _Connection)
+            _cb_Transaction = New OleDbCommandBuilder(_da_EmployeeProjectData)
             If _GetEmployeeProjectDataQuery.IndexOf("?"c) >= 0 Then
                 _da_EmployeeProjectData.SelectCommand.Parameters.AddWithValue("@ProjectID", _ProjectID)
             End If
@@ -188,10 +189,10 @@ Namespace BQTimeEntry
                 _dt_EmployeeProjectData = Me.GetEmployeeProjectData
             End If
             Dim dtr_employeeproject As DataRow() = _dt_EmployeeProjectData.Select("ProjectID='" & _
-                                                                                  _ProjectID & _
+                                                                                  _ProjectID.Replace("'", "''") & _
                                                                                   "' AND EmployeeID='" & _
-                                                                                  _EmployeeID & _
-                                                                                  "' AND ID='" & ID & "'")
+                                                                                  _EmployeeID.Replace("'", "''") & _
+                                                                                  "' AND ID='" & ID.Replace("'", "''") & "'")
 
             If dtr_employeeproject.Length = 0 Then
                 Return True
@@ -201,9 +202,9 @@ Namespace BQTimeEntry
             End If
         End Function
         Public Function InsertRecord() As Boolean
-            ' Result codes: "3" a row was saved, "1" activity rejected, "2" expense rejected, and
-            ' "12" both rejected, because the expense step appends "2" to "1". It stays empty when
-            ' neither ID was given.
+            ' Result codes: "3" a row was saved, "1" activity rejected, "2" expense rejected; the
+            ' expense step appends its code to the activity's. It stays empty when neither ID was
+            ' given.
             Dim result As String = String.Empty
             If _ProjectID.Length = 0 Or _EmployeeID.Length = 0 Then
                 _RtnMessage = "Please enter all the required fields" & _
@@ -255,13 +256,13 @@ Namespace BQTimeEntry
                         _dt_EmployeeProjectData.Rows.Add(dr_EmployeeProjectData)
                         _da_EmployeeProjectData.Update(_dt_EmployeeProjectData)
                         'if you are here, data saved successfully
-                        result = "3"
+                        result = result & "3"
                     Else
                         result = result & "2"
                     End If
                 End If
 
-                If result = "1" Or result = "2" Or result = "12" Then
+                If result.Contains("1") Or result.Contains("2") Then
                     _RtnMessage = "Some of the entries were not successfully saved as they would create duplicate entries."
                     Return False
                 Else
@@ -275,7 +276,7 @@ Namespace BQTimeEntry
                 End If
 
             Catch e As Exception
-                ' An exception returns False and leaves ConfirmationMessage as it was.
+                _RtnMessage = e.Message
                 Return False
             End Try
 
@@ -288,16 +289,17 @@ Namespace BQTimeEntry
         ''' If LineID is Nothing, ToString throws before the Try.
         ''' </summary>
         Public Function DeleteRecord() As Boolean
+            Dim deleteQuery As String
             If _DatabaseType = BQTimeEntry.DataBaseType.MSAccess Then
-                _DelQuery = _DelQuery & "{" & _LineID.ToString & "}"
+                deleteQuery = _DelQuery & "{" & _LineID.ToString & "}"
             Else
-                _DelQuery = _DelQuery & "'{" & _LineID.ToString & "}'"
+                deleteQuery = _DelQuery & "'{" & _LineID.ToString & "}'"
             End If
 
             Dim Command As OleDbCommand
 
             Try
-                Command = New OleDbCommand(_DelQuery, _Connection)
+                Command = New OleDbCommand(deleteQuery, _Connection)
                 Command.ExecuteNonQuery()
                 _RtnMessage = "Data deleted successfully."
                 Return True
@@ -388,6 +390,7 @@ Namespace BQTimeEntry
 
                 Return True
             Catch e As Exception
+                _RtnMessage = e.Message
                 Return False
             End Try
         End Function
@@ -398,16 +401,16 @@ Namespace BQTimeEntry
         ''' holding the duplicate text.
         ''' </summary>
         Public Function GetUnits(ByVal ID As String) As Double
-            If CheckForDuplicateRecord(ID) Then
+            If CheckForDuplicateRecord(ID) Or _ProjectID.Length = 0 Or _EmployeeID.Length = 0 Then
                 Exit Function
             Else
                 'we now check whether the matching projectid, employeeid, ID combination exists or not
 
                 Dim tmpRows As DataRow() = _dt_EmployeeProjectData.Select("ProjectID='" & _
-                                                                                 _ProjectID & _
+                                                                                 _ProjectID.Replace("'", "''") & _
                                                                                  "' AND EmployeeID='" & _
-                                                                                 _EmployeeID & _
-                                                                                 "' AND ID='" & ID & "'")
+                                                                                 _EmployeeID.Replace("'", "''") & _
+                                                                                 "' AND ID='" & ID.Replace("'", "''") & "'")
 
                 _EUnits = CDbl(tmpRows(0).Item("Units"))
                 _AUnits = CDbl(tmpRows(0).Item("Units"))

@@ -115,8 +115,8 @@ Public Class RatesForTimeEntry
         SQLString &= "ActivityGroupDetail.ActivityID , EmployeeGroupDetail.EmployeeID, "
         ' Both employee cost rates are multiplied by OverheadFactor in the query, so EmpCostRate
         ' and EmpOTCostRate below already include overhead. The bill rates do not.
-        SQLString &= "Employee.EmpBillRate, Employee.EmpCostRate*Employee.OverheadFactor AS EmpCostRate,  "
-        SQLString &= "Employee.EmpOTBillRate, Employee_1.EmpBillRate, Employee_1.EmpOTCostRate*Employee_1.OverheadFactor AS EmpOTCostRate "
+        SQLString &= "Employee.EmpBillRate AS EmpBillRate, Employee.EmpCostRate*Employee.OverheadFactor AS EmpCostRate,  "
+        SQLString &= "Employee.EmpOTBillRate, Employee_1.EmpBillRate AS DirectEmpBillRate, Employee_1.EmpOTCostRate*Employee_1.OverheadFactor AS EmpOTCostRate "
         SQLString &= " FROM Employee RIGHT JOIN (((FeeScheduleDetail AS fsd LEFT JOIN ActivityGroupDetail "
         SQLString &= "ON fsd.AGID = ActivityGroupDetail.AGID) LEFT JOIN EmployeeGroupDetail ON "
         SQLString &= "fsd.EGID = EmployeeGroupDetail.EGID) LEFT JOIN Employee AS Employee_1 ON "
@@ -162,7 +162,7 @@ Public Class RatesForTimeEntry
                     If Not FSOTMulti = "" And Not FSOTMulti = "0" Then
                         OTBillRate = (.Rows(0).Item("FSBillRate")) & ""
                         If OTBillRate = "" Then
-                            OTBillRate = CStr(.Rows(0).Item("Employee_1.EmpBillRate"))
+                            OTBillRate = CStr(.Rows(0).Item("DirectEmpBillRate"))
                         End If
                         _BillRate = CDec(CDbl(OTBillRate) * CDbl((.Rows(0).Item("FSOTMulti"))))
                         FSCostRate = (.Rows(0).Item("FSCostRate")) & ""
@@ -213,7 +213,7 @@ Public Class RatesForTimeEntry
                                 ' non-empty activity cost rate overrides the employee cost found
                                 ' above. This override is applied only on this path.
                                 If _ProjectTable.Rows(0).Item("ACRateSwitch") = -1 Then
-                                    ls_TempRate = _ActivityTable.Rows(0).Item("AC_CostRate")
+                                    ls_TempRate = _ActivityTable.Rows(0).Item("AC_CostRate").ToString
                                     If ls_TempRate <> "" Then
                                         _CostRate = (CDec(ls_TempRate))
                                     End If
@@ -260,7 +260,7 @@ Public Class RatesForTimeEntry
 
                     If IsDBNull(.Rows(0).Item("FSCostRate")) = False Then
                         If CDec(.Rows(0).Item("FSCostRate")) = 0 Then
-                            _CostRate = CDec(.Rows(0).Item("EmpCostRate"))
+                            If IsDBNull(.Rows(0).Item("EmpCostRate")) = False Then _CostRate = CDec(.Rows(0).Item("EmpCostRate"))
                         Else
                             _CostRate = CDec(.Rows(0).Item("FSCostRate"))
                         End If
@@ -287,22 +287,22 @@ Public Class RatesForTimeEntry
     Private Sub GetRatesFromActivityTable()
 
         If _IsOT = True And _IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = False Then
-            ls_TempRate = _ActivityTable.Rows(0).Item("OTBR")
+            ls_TempRate = _ActivityTable.Rows(0).Item("OTBR").ToString
             If ls_TempRate <> "" Then
                 _BillRate = (CDec(ls_TempRate))
             Else
                 _BillRate = 0
             End If
-            ls_TempRate = _ActivityTable.Rows(0).Item("AC_CostRate")
+            ls_TempRate = _ActivityTable.Rows(0).Item("AC_CostRate").ToString
             If ls_TempRate <> "" Then
                 _CostRate = (CDec(ls_TempRate))
             End If
         ElseIf (_IsOT = True And _IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = True) Or _IsOT = False Then
-            ls_TempRate = _ActivityTable.Rows(0).Item("AC_BillRate")
+            ls_TempRate = _ActivityTable.Rows(0).Item("AC_BillRate").ToString
             If ls_TempRate <> "" Then
                 _BillRate = (CDec(ls_TempRate))
             End If
-            ls_TempRate = _ActivityTable.Rows(0).Item("AC_CostRate")
+            ls_TempRate = _ActivityTable.Rows(0).Item("AC_CostRate").ToString
             If ls_TempRate <> "" Then
                 _CostRate = (CDec(ls_TempRate))
             End If
@@ -322,7 +322,7 @@ Public Class RatesForTimeEntry
             If ls_TempRate <> "" And ls_TempRate <> "0" Then
                 _BillRate = (CDec(ls_TempRate))
             Else
-                ls_TempRate = _EmployeeTable.Rows(0).Item("EmpBillRate")
+                ls_TempRate = _EmployeeTable.Rows(0).Item("EmpBillRate").ToString
                 If ls_TempRate <> "" Then
                     _BillRate = (CDec(ls_TempRate))
                 End If
@@ -331,7 +331,7 @@ Public Class RatesForTimeEntry
             If ls_TempRate <> "" And ls_TempRate <> "0" Then
                 _CostRate = (CDec(ls_TempRate))
             Else
-                ls_TempRate = _EmployeeTable.Rows(0).Item("EmpCostRate")
+                ls_TempRate = _EmployeeTable.Rows(0).Item("EmpCostRate").ToString
                 If ls_TempRate <> "" Then
                     _CostRate = (CDec(ls_TempRate))
                 End If
@@ -342,7 +342,7 @@ Public Class RatesForTimeEntry
             If ls_TempRate <> "" Then
                 _BillRate = (CDec(ls_TempRate))
             End If
-            ls_TempRate = _EmployeeTable.Rows(0).Item("EmpCostRate")
+            ls_TempRate = _EmployeeTable.Rows(0).Item("EmpCostRate").ToString
             If ls_TempRate <> "" Then
                 _CostRate = (CDec(ls_TempRate))
             End If
