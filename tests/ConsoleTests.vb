@@ -86,6 +86,19 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
+    Public Sub VendorGroupsViewWithoutARangeListsEveryone()
+        Dim f = OpenConsole()
+        f.cmbViewBy.Text = mdlGProc.gs_Vendor_CusLabels(0) & " Groups"
+        f.cmbEmpfrom.Text = ""
+        Using d As New Dialogs
+            Run(f, "fp_DetailsGrid")
+            Assert.Empty(d.Messages)
+        End Using
+        Assert.Equal(3, f.grdDetails.Rows.Count)
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub PrintToolShowsAPreview()
         Dim f = OpenConsole()
         Using d As New Dialogs

@@ -98,6 +98,11 @@ Public Class GroupTests
             Run(g, "cmdPrint_Click")
             Assert.True(d.Shown("Employee Groups"))
         End Using
+        mdlGProc.gs_GroupingType = "VENDOR"
+        Using d As New Dialogs
+            Run(g, "cmdPrint_Click")
+            Assert.True(d.Shown("Employee Groups"))
+        End Using
         g.Close()
     End Sub
 

@@ -126,6 +126,7 @@ Module GetRegistrySettings
                 Return ""
             End If
             TheValueString = FOLDERKEY.GetValue(value, "")
+            FOLDERKEY.Close()
             Return TheValueString
         Catch ex As Exception
             MessageBox.Show(Err.Description)
@@ -719,13 +720,13 @@ gp_GetPreferencesDropDowns_err:
                 gridname.DisplayLayout.Bands.Item(0).Override.RowAlternateAppearance.ForeColor = System.Drawing.ColorTranslator.FromOle(CInt(tempval))
             End If
         End If
-        tempval = Trim(gf_GetRegistryPrefs(frmname, "CFODD"))
+        tempval = Trim(gf_GetRegistryPrefs(frmname, "CBEVEN"))
         If tempval <> "" Then
-            gridname.DisplayLayout.Bands.Item(0).Override.RowAlternateAppearance.ForeColor = System.Drawing.ColorTranslator.FromOle(CInt(tempval))
+            gridname.DisplayLayout.Bands.Item(0).Override.RowAppearance.BackColor = System.Drawing.ColorTranslator.FromOle(CInt(tempval))
         Else
-            tempval = Trim(gf_GetSettings(frmname, "CFODD"))
+            tempval = Trim(gf_GetSettings(frmname, "CBEVEN"))
             If tempval <> "" Then
-                gridname.DisplayLayout.Bands.Item(0).Override.RowAlternateAppearance.ForeColor = System.Drawing.ColorTranslator.FromOle(CInt(tempval))
+                gridname.DisplayLayout.Bands.Item(0).Override.RowAppearance.BackColor = System.Drawing.ColorTranslator.FromOle(CInt(tempval))
             End If
         End If
         tempval = Trim(gf_GetRegistryPrefs(frmname, "CFEVEN"))
@@ -802,11 +803,11 @@ gp_GetPreferencesDropDowns_err:
         ' Setting column widht and property for first grid
         prebuffer = frmname & "\" & gridname.Name
         For i = 0 To rows - 1
-            tempval = gf_RegistryRetrieveColWidths(prebuffer, i, FormName) & ""
+            tempval = gf_RegistryRetrieveColWidths(frmname, i, gridname.Name) & ""
             If Trim(tempval) <> "" Then
                 gridname.DisplayLayout.Bands.Item(0).Columns.Item(i).Width = CInt(tempval)
             End If
-            tempval = gf_RegistryRetrieveColPos(prebuffer, i, FormName) & ""
+            tempval = gf_RegistryRetrieveColPos(frmname, i, gridname.Name) & ""
             If Trim(tempval) <> "" Then
                 gridname.DisplayLayout.Bands.Item(0).Columns.Item(i).Header.VisiblePosition = CInt(tempval)
             End If
@@ -816,11 +817,11 @@ gp_GetPreferencesDropDowns_err:
         ' Setting column widht and property for Second grid
         prebuffer = frmname & "\" & gridname2.Name
         For i = 0 To rows2 - 1
-            tempval = gf_RegistryRetrieveColWidths(prebuffer, i, FormName) & ""
+            tempval = gf_RegistryRetrieveColWidths(frmname, i, gridname2.Name) & ""
             If Trim(tempval) <> "" Then
                 gridname2.DisplayLayout.Bands.Item(0).Columns.Item(i).Width = CInt(tempval)
             End If
-            tempval = gf_RegistryRetrieveColPos(prebuffer, i, FormName) & ""
+            tempval = gf_RegistryRetrieveColPos(frmname, i, gridname2.Name) & ""
             If Trim(tempval) <> "" Then
                 gridname2.DisplayLayout.Bands.Item(0).Columns.Item(i).Header.VisiblePosition = CInt(tempval)
             End If
@@ -1027,6 +1028,7 @@ gp_GetPreferencesTWO_err:
         ' OleDb binds parameters by position, so the "@ParamName" label is not matched against the
         ' "?" placeholder.
         Dim cmd As New OleDbCommand(sql, cnGlobal)
+        sql = String.Empty
         cmd.Parameters.AddWithValue("@ParamName", ParamName)
         ' A missing row gives Nothing, and appending "" turns it into an empty string.
         sql = cmd.ExecuteScalar & ""

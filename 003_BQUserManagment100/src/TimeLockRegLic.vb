@@ -395,7 +395,7 @@ Public Module TimeLockRegLic
                     Case 28
                         Return "0|1|1|1|1"
                     Case 29
-                        Return "1|1|1|1|1| "
+                        Return "1|1|1|1|1|"
                     Case 30
                         Return "1|1|"
                     Case 31

@@ -170,7 +170,7 @@ Public Class frmGroupNew
             Me.Close()
 
         Catch SQLExcept As Exception
-
+            MessageBox.Show("An error has occurred.  The new group was not created." & vbCrLf & SQLExcept.Message, "VelroVio", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Runs on success and on failure, so the wait cursor never stays on.
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -418,7 +418,7 @@ Public Class frmGroupNew
 
 
             Catch SQLExcept As Exception
-
+                MessageBox.Show(SQLExcept.Message, "VelroVio", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
 

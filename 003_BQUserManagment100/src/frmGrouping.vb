@@ -1159,7 +1159,7 @@ Err_Handler:
 
         'Setup report information and call the print engine
         Select Case gs_GroupingType
-            Case "EMPLOYEE"
+            Case "EMPLOYEE", "VENDOR"
 
                 ls_ReportPath = gs_ReportDir & "Employee\Employee Groups.rpt"
                 ' The lower and upper bounds are the same ID, which selects exactly one group. For

@@ -467,7 +467,7 @@ Partial Public Class frmUserManagment
 
                 Case gs_Vendor_CusLabels(0) + " Groups"
                     If cmbEmpfrom.Text = "" Or cmbTo.Text = "" Then
-                        strQuery = "SELECT EmployeeID, BQuser  FROM Employee;"
+                        strQuery = "SELECT EmployeeID, BQuser,Status,EmpNSS  FROM Employee;"
                     Else
                         strQuery = "SELECT Distinct Employee.EmployeeID, Employee.BQUser,Employee.Status, Employee.EmpNSS  FROM Employee LEFT JOIN EmployeeGroupDetail ON  EmployeeGroupDetail.EmployeeID=Employee.EmployeeID  WHERE EGID between '" & strFromID & "' AND '" & strToID & "' AND Employee.IsSub<>0;"
                     End If
@@ -507,7 +507,7 @@ Partial Public Class frmUserManagment
             strQryAS = "AS" & s_prodVersion
 
             If dtEmployees Is Nothing Then
-                strAppQry = "SELECT EmployeeID, BQuser,Status   FROM Employee;"
+                strAppQry = "SELECT EmployeeID, BQuser,Status,EmpNSS   FROM Employee;"
                 dtEmployees = gf_genericQueryExecute(strAppQry)
             End If
             For iRow = 0 To dtEmployees.Rows.Count - 1
@@ -531,6 +531,8 @@ Partial Public Class frmUserManagment
             grdDetails.EndUpdate()
 
         Catch ex As Exception
+            grdDetails.EndUpdate()
+            MessageBox.Show(ex.Message)
         Finally
             Cursor.Current = Cursors.Default
         End Try
@@ -550,7 +552,7 @@ Partial Public Class frmUserManagment
         Dim strEmployees As String = "'"
         strTo = cmbTo.SelectedRow.Index
         strFrom = cmbEmpfrom.SelectedRow.Index
-        For i = strFrom To strTo
+        For i = Math.Min(strFrom, strTo) To Math.Max(strFrom, strTo)
             ' Single quotes inside an ID are doubled so that each ID stays inside its own quoted
             ' literal.
             strEmployees += Replace(cmbEmpfrom.Rows(i).Cells("EmployeeID").Value & "", "'", "''") & "','"

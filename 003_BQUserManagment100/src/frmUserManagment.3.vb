@@ -399,7 +399,7 @@ Partial Public Class frmUserManagment
         e.Layout.Bands(0).Columns("BQ").Header.VisiblePosition = 2
         e.Layout.Bands(0).Columns("BQ").Header.Caption = "VelroVio"
 
-        e.Layout.Bands(0).Columns("BQ").Layout.Override.HeaderClickAction = Infragistics.Win.UltraWinGrid.HeaderClickAction.Select
+        e.Layout.Bands(0).Override.HeaderClickAction = Infragistics.Win.UltraWinGrid.HeaderClickAction.Select
 
         e.Layout.Bands(0).Columns("WS").Header.VisiblePosition = 3
         e.Layout.Bands(0).Columns("WS").Header.Caption = "Web Suite"

@@ -465,13 +465,13 @@ Partial Public Class frmUserManagment
             & "Employee.EmpFName  FROM(Employee) WHERE (((Employee.BQUser)=-1));"
 
         ' Fill appends the BQ users to the web users already loaded. An employee who is in both
-        ' appears twice, because no primary key merges the rows.
+        ' is listed once, because the distinct rows are taken below.
         da = New OleDbDataAdapter(strSQL, cnGlobal)
 
         da.Fill(dtAssignedUsers)
 
         Try
-            dr = dtAssignedUsers.Select("Distinct EmployeeID<>""")
+            dtAssignedUsers = dtAssignedUsers.DefaultView.ToTable(True)
         Catch ex As Exception
 
         End Try

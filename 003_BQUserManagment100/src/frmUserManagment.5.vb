@@ -149,7 +149,7 @@ Partial Public Class frmUserManagment
                             bFlag = True
                             If sTemp <> "ProductsEmployees" Then
                                 For col = 0 To grdDetails.Selected.Cells.Count - 1
-                                    cmdGridDetailsUpdate(False, grdDetails.Rows(grdDetails.Selected.Cells(col).Row.Index).Cells("ProductsEmployees").Value, sTemp)
+                                    cmdGridDetailsUpdate(False, grdDetails.Rows(grdDetails.Selected.Cells(col).Row.Index).Cells("ProductsEmployees").Value, grdDetails.Selected.Cells(col).Column.Key)
                                     grdDetails.Selected.Cells(col).Value = False
                                 Next
                             End If
@@ -201,8 +201,7 @@ Partial Public Class frmUserManagment
                         Next
                         'if the cells are selected and set exceptions is pressed
                         If Not grdDetails.Selected Is Nothing Then
-                            ' The feature key comes from the first selected cell and is used for
-                            ' every selected cell. Each cell's own row supplies only the
+                            ' Each selected cell's own column gives the feature and its row the
                             ' ProductsEmployees value.
                             sTemp = grdDetails.Selected.Cells(0).Column.Key
                             bFlag = True
@@ -210,7 +209,7 @@ Partial Public Class frmUserManagment
                                 For col = 0 To grdDetails.Selected.Cells.Count - 1
                                     'to avoid multiple updations
                                     If bFlag Then
-                                        bFlag = cmdGridDetailsUpdate(True, grdDetails.Rows(grdDetails.Selected.Cells(col).Row.Index).Cells("ProductsEmployees").Value, sTemp)
+                                        bFlag = cmdGridDetailsUpdate(True, grdDetails.Rows(grdDetails.Selected.Cells(col).Row.Index).Cells("ProductsEmployees").Value, grdDetails.Selected.Cells(col).Column.Key)
                                         grdDetails.Selected.Cells(col).Value = bFlag
                                     End If
                                 Next
@@ -407,16 +406,15 @@ Partial Public Class frmUserManagment
                     Next
                     'if the cells are selected and set exceptions is pressed
                     If Not grdDetails.Selected Is Nothing Then
-                        ' The feature key comes from the first selected cell and is used for every
-                        ' selected cell. Each cell's own row supplies only the ProductsEmployees
-                        ' value.
+                        ' Each selected cell's own column gives the feature and its row the
+                        ' ProductsEmployees value.
                         sTemp = grdDetails.Selected.Cells(0).Column.Key
                         bFlag = True
                         If sTemp <> "ProductsEmployees" Then
                             For col = 0 To grdDetails.Selected.Cells.Count - 1
                                 'to avoid multiple updations
                                 If bFlag Then
-                                    bFlag = cmdGridDetailsUpdate(True, grdDetails.Rows(grdDetails.Selected.Cells(col).Row.Index).Cells("ProductsEmployees").Value, sTemp)
+                                    bFlag = cmdGridDetailsUpdate(True, grdDetails.Rows(grdDetails.Selected.Cells(col).Row.Index).Cells("ProductsEmployees").Value, grdDetails.Selected.Cells(col).Column.Key)
                                     grdDetails.Selected.Cells(col).Value = bFlag
                                 End If
                             Next
@@ -514,7 +512,7 @@ Partial Public Class frmUserManagment
                         bFlag = True
                         If sTemp <> "ProductsEmployees" Then
                             For col = 0 To grdDetails.Selected.Cells.Count - 1
-                                cmdGridDetailsUpdate(False, grdDetails.Rows(grdDetails.Selected.Cells(col).Row.Index).Cells("ProductsEmployees").Value, sTemp)
+                                cmdGridDetailsUpdate(False, grdDetails.Rows(grdDetails.Selected.Cells(col).Row.Index).Cells("ProductsEmployees").Value, grdDetails.Selected.Cells(col).Column.Key)
                                 grdDetails.Selected.Cells(col).Value = False
                             Next
                         End If

@@ -81,6 +81,7 @@ Partial Public Class frmUserManagment
 
             cmdGridDetailsUpdate = True
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Function
     ''' <summary>
@@ -108,6 +109,7 @@ Partial Public Class frmUserManagment
                             ' Replace.
                             sqlstr = "Update Employee Set BQUser=-1 where EmployeeID='" & Replace(grdDetails.ActiveRow.Cells("ProductsEmployees").Value & "", "'", "''") & "';"
                             gf_GenericNonQueryExecute(sqlstr)
+                            grdDetails.ActiveCell.Value = True
                         Else
 
                             strcode = ff_GetLicTable(grdDetails.ActiveCell.Column.Key).Rows(0)("AppCode")
@@ -147,6 +149,7 @@ Partial Public Class frmUserManagment
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub fp_FillCombos()

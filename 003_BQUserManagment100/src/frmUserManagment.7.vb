@@ -275,7 +275,7 @@ BQTLock_ERR:
     ''' A template name of "Default" or blank applies the built-in defaults module by module; any
     ''' other name copies that template's rows, one per module, onto the employee.
     ''' </summary>
-    Private Sub fp_SecuritySave(ByVal explicitlyUpdate As Boolean, ByVal EmpID As String)
+    Private Function fp_SecuritySave(ByVal explicitlyUpdate As Boolean, ByVal EmpID As String) As Boolean
         Dim sSql As String
         Dim oCmd As OleDbCommand
         Dim daSecurityTemplate As OleDbDataAdapter
@@ -346,12 +346,14 @@ BQTLock_ERR:
                         sNewTemplateEmployeeSettings = dtTemplateSettings.Rows(i).Item(1) & ""
 
                     End If
-                    gf_setSecuritySettings(CInt(dtTemplateSettings.Rows(i).Item(0)), EmpID, sNewTemplateEmployeeSettings, errorMessage)
+                    If gf_setSecuritySettings(CInt(dtTemplateSettings.Rows(i).Item(0)), EmpID, sNewTemplateEmployeeSettings, errorMessage) <> 0 Then Throw New ApplicationException(errorMessage)
                 Next
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message)
+                Return False
             Finally
-                daSecurityTemplate.Dispose()
+                If daSecurityTemplate IsNot Nothing Then daSecurityTemplate.Dispose()
                 daSecurityTemplate = Nothing
                 dtTemplateSettings.Dispose()
                 dtTemplateSettings = Nothing
@@ -361,12 +363,12 @@ BQTLock_ERR:
             End Try
         End If
 
-        ' Runs for both branches and after the Try, so EmpNSS is written even when applying the
-        ' template threw. Quotes are doubled so a name with an apostrophe stays inside the
+        ' Runs for both branches after the Try, so EmpNSS is written only when the template was
+        ' applied. Quotes are doubled so a name with an apostrophe stays inside the
         ' literal.
         gf_GenericNonQueryExecute("Update Employee set EmpNSS='" & Replace(cmbNSS.Text, "'", "''") & "' where EmployeeID='" & Replace(EmpID, "'", "''") & "'")
-
-    End Sub
+        Return True
+    End Function
     Private Sub fp_AssignSecurityDefaults(ByVal ls_EmpID As String)
 
         Dim iModuleID As Integer
@@ -424,9 +426,8 @@ BQTLock_ERR:
                 Catch ex As Exception
 
                 End Try
-                fp_SecuritySave(True, sEmpID)
                 ' This message is cleared whenever the active tab changes.
-                sbfrmMain.Items(0).Text = "Security assigned successfully"
+                If fp_SecuritySave(True, sEmpID) Then sbfrmMain.Items(0).Text = "Security assigned successfully"
             End If
 
         End If

@@ -846,7 +846,7 @@ Module mdlGProc
             resInt = cmd.ExecuteNonQuery
 
         Catch ex As Exception
-
+            Throw
 
         Finally
             cmd.Dispose()
