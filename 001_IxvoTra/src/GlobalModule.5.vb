@@ -483,7 +483,7 @@ PosFound:
             For i = 0 To gridName.Rows.Count - 1
                 iLastSelectedRow = gridName.Rows(i).Index
                 If strCompareCriteria.ToUpper = gridName.Rows(i).Cells(SearchField1).Value.ToUpper Then
-                    ugr = gridName.Rows(i)
+                    ugr = gridName.Rows(iLastSelectedRow)
                     gridName.DisplayLayout.RowScrollRegions(0).ScrollRowIntoView(ugr)
                     gridName.ActiveRow = ugr
                     gridName.Select()

@@ -801,13 +801,12 @@ gp_GetPreferencesDropDowns_err:
         End If
 
         ' Setting column widht and property for first grid
-        prebuffer = frmname & "\" & gridname.Name
         For i = 0 To rows - 1
-            tempval = gf_RegistryRetrieveColWidths(frmname, i, gridname.Name) & ""
+            tempval = gf_RegistryRetrieveColWidths(frmname, i, FormName) & ""
             If Trim(tempval) <> "" Then
                 gridname.DisplayLayout.Bands.Item(0).Columns.Item(i).Width = CInt(tempval)
             End If
-            tempval = gf_RegistryRetrieveColPos(frmname, i, gridname.Name) & ""
+            tempval = gf_RegistryRetrieveColPos(frmname, i, FormName) & ""
             If Trim(tempval) <> "" Then
                 gridname.DisplayLayout.Bands.Item(0).Columns.Item(i).Header.VisiblePosition = CInt(tempval)
             End If
@@ -815,7 +814,6 @@ gp_GetPreferencesDropDowns_err:
         Next i
 
         ' Setting column widht and property for Second grid
-        prebuffer = frmname & "\" & gridname2.Name
         For i = 0 To rows2 - 1
             tempval = gf_RegistryRetrieveColWidths(frmname, i, gridname2.Name) & ""
             If Trim(tempval) <> "" Then

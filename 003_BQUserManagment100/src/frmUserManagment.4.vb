@@ -450,7 +450,6 @@ Partial Public Class frmUserManagment
         Dim strSQL As String
         Dim dtAssignedUsers As DataTable
         Dim foundrowsAssignedUsers() As DataRow
-        Dim dr() As DataRow
         Dim da As OleDbDataAdapter
         strSQL = "SELECT DISTINCT Employee.EmployeeID, " _
                 & "Employee.EmpLName, " _
