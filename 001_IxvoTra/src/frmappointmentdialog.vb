@@ -64,6 +64,11 @@ Partial Public Class frmappointmentdialog
     Friend WithEvents lblduration As Infragistics.Win.Misc.UltraLabel
     Friend WithEvents chkProjControl As Infragistics.Win.UltraWinEditors.UltraCheckEditor
     Friend WithEvents lblMemo As System.Windows.Forms.Label
+    Friend WithEvents chkApprove As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents txtLocation As Infragistics.Win.UltraWinEditors.UltraTextEditor
+    Friend WithEvents chkEmpControl As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents MsgImageList As System.Windows.Forms.ImageList
+    Friend WithEvents chkbillable As Infragistics.Win.UltraWinEditors.UltraCheckEditor
 #End Region
 
     Public MyDataTimecard As String
