@@ -97,7 +97,7 @@ Partial Module GlobalModule
 
                 .Bands(i).Override.RowAlternateAppearance.BackColor = Color.White
                 .Bands(i).Override.RowAlternateAppearance.BackColor2 = Color.GhostWhite
-                .Bands(i).Override.RowAlternateAppearance.BackHatchStyle = CType(29, Infragistics.Win.BackHatchStyle)
+                .Bands(i).Override.RowAlternateAppearance.BackHatchStyle = Infragistics.Win.BackHatchStyle.LightDownwardDiagonal
                 .Bands(i).Override.RowAlternateAppearance.BorderColor = Color.Transparent
                 .Bands(i).Override.RowAppearance.BackColor = Color.White
                 .Bands(i).Override.RowAlternateAppearance.BackGradientStyle = Infragistics.Win.GradientStyle.None
@@ -108,7 +108,7 @@ Partial Module GlobalModule
                 .Override.RowSelectors = Infragistics.Win.DefaultableBoolean.True
                 .Override.RowSelectorAppearance.BackColor = Color.White
                 .Override.RowSelectorAppearance.BackColor2 = Color.LightSteelBlue
-                .Override.RowSelectorAppearance.BackGradientStyle = CType(20, Infragistics.Win.GradientStyle)
+                .Override.RowSelectorAppearance.BackGradientStyle = Infragistics.Win.GradientStyle.HorizontalWithMirror
             Else
                 .Override.RowSelectors = Infragistics.Win.DefaultableBoolean.False
             End If

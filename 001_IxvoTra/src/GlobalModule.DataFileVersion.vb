@@ -493,8 +493,8 @@ ErrTable:
             Message = Message & "Would you like to provide the correct Password?" & vbLf & vbLf
 
             iret = MsgBox(Message, MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "VelroVio Assistant")
-            ' 6 is the Yes result of MsgBox. Answering No returns 0 through Lp1.
-            If iret = 6 Then
+            ' Answering No returns 0 through Lp1.
+            If iret = MsgBoxResult.Yes Then
 
                 objfrmDLg.Label1.Text = "Please enter your database password"
                 objfrmDLg.ShowDialog()

@@ -324,7 +324,7 @@ Dim ff As frmMain
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         ' Enter is turned into Tab, so it moves to the next control. Handled keeps the character
         ' out of the box.
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Return Then
             KeyAscii = 0
             System.Windows.Forms.SendKeys.Send("{TAB}")
         End If
@@ -336,7 +336,7 @@ Dim ff As frmMain
 	
 	Private Sub txtpw_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtpw.KeyPress
 		Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
-		If KeyAscii = 13 Then
+		If KeyAscii = System.Windows.Forms.Keys.Return Then
 			KeyAscii = 0
 			System.Windows.Forms.SendKeys.Send("{TAB}")
 		End If

@@ -125,8 +125,8 @@ Partial Public Class frmappointmentdialog
                 fo_dataadapterLocal = New OleDbDataAdapter("SELECT EmpBillRate, EmpCostRate FROM EMPLOYEE WHERE EmployeeID = ?", cnGlobal)
                 fo_dataadapterLocal.SelectCommand.Parameters.AddWithValue("@EmployeeID", empID & "")
                 ' Cleared for the same reason, so Rows(0) is this employee's row.
-                If Not f_dsCombos.Tables("EmployeecHECK") Is Nothing Then f_dsCombos.Tables("EmployeecHECK").Clear()
-                fo_dataadapterLocal.Fill(f_dsCombos, "EmployeecHECK")
+                If Not f_dsCombos.Tables("EmployeeCheck") Is Nothing Then f_dsCombos.Tables("EmployeeCheck").Clear()
+                fo_dataadapterLocal.Fill(f_dsCombos, "EmployeeCheck")
                 fo_dataadapterLocal.Dispose()
                 'If there is no entry in the FS with the AC and the employee ID then the following code is executed
 
@@ -183,7 +183,7 @@ Partial Public Class frmappointmentdialog
                 ' overridden by the activity rates.
                 If f_dsCombos.Tables("FS").Rows.Count = 0 Then
 
-                    If f_dsCombos.Tables("EmployeecHECK").Rows.Count > 0 Then
+                    If f_dsCombos.Tables("EmployeeCheck").Rows.Count > 0 Then
                         'Changes on 05/14/2008 for OT Activity/Employee Setting
                         'Store the OT Rates
                         If OT = -1 And gDeclartion.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = False Then
@@ -346,7 +346,7 @@ Partial Public Class frmappointmentdialog
                                     ' A zero fee schedule bill rate falls back to the employee's
                                     ' own bill rate.
                                     If fs_FSBillRate = "" Or fs_FSBillRate = "0" Then
-                                        fs_BillRate = f_dsCombos.Tables("EmployeecHECK").Rows(0)("EmpBillRate")
+                                        fs_BillRate = f_dsCombos.Tables("EmployeeCheck").Rows(0)("EmpBillRate")
                                     Else
                                         fs_BillRate = fs_FSBillRate
                                     End If
@@ -367,7 +367,7 @@ Partial Public Class frmappointmentdialog
                                 ' EmpBillRate is always the base for the overtime bill rate.
                                 If fs_checkbillrate = "" Or fs_checkbillrate = "0" Then
 
-                                    fs_checkbillrate = f_dsCombos.Tables("EmployeecHECK").Rows(0)("EmpBillRate")
+                                    fs_checkbillrate = f_dsCombos.Tables("EmployeeCheck").Rows(0)("EmpBillRate")
 
                                 End If
                                 fs_BillRate = CDbl(fs_checkbillrate) * CDbl(.Rows(0)("FSOTMulti"))
@@ -386,9 +386,9 @@ Partial Public Class frmappointmentdialog
                                 ' bill rate, otherwise e.g. 40 × 2.5 = 100 from the cost rate;
                                 ' with neither set, the bill rate is left unchanged.
                                 If fs_FSMarkUp <> "" Then
-                                    fs_BillRate = CDbl(f_dsCombos.Tables("EmployeecHECK").Rows(0)("EmpBillRate")) * CDbl(.Rows(0)("FSBRMarkup"))
+                                    fs_BillRate = CDbl(f_dsCombos.Tables("EmployeeCheck").Rows(0)("EmpBillRate")) * CDbl(.Rows(0)("FSBRMarkup"))
                                 ElseIf fs_DirectMulti <> "" Then
-                                    fs_BillRate = CDbl(f_dsCombos.Tables("EmployeecHECK").Rows(0)("EmpCostRate")) * CDbl(.Rows(0)("FSDirectMulti"))
+                                    fs_BillRate = CDbl(f_dsCombos.Tables("EmployeeCheck").Rows(0)("EmpCostRate")) * CDbl(.Rows(0)("FSDirectMulti"))
                                 End If
                                 'Costrate on the FeeSchedule Details Screen is an Direct Override for the Costrate on the
                                 'FeeSchedule Details Screen. Currently this field is disabled.

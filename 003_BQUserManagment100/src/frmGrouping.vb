@@ -1291,12 +1291,12 @@ Err_Handler:
 
     End Sub
 
-    Private Sub frmGrouping2_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub frmGrouping_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
 
     End Sub
 
-    Private Sub frmGrouping2_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
+    Private Sub frmGrouping_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
 
         On Error GoTo Err_Handler
         Cursor.Current = Cursors.WaitCursor

@@ -118,14 +118,14 @@ Partial Public Class frmUserManagment
                 drwnew.Item(4) = dtBQ.Rows(0).Item("InUse")
                 ff_chknumOfUsers("BQ", iInUse, 0, True, gs_BQFlavor)
                 drwnew.Item(5) = iInUse
-                iUsers = iiif(dtBQ.Rows(0).Item("NumofUsers"))
+                iUsers = ff_NullToZero(dtBQ.Rows(0).Item("NumofUsers"))
 
             Else
                 drwnew.Item(4) = 0
                 drwnew.Item(5) = 0
                 iUsers = 0
             End If
-            iUsers = iiif(dtBQ.Rows(0).Item("NumofUsers"))
+            iUsers = ff_NullToZero(dtBQ.Rows(0).Item("NumofUsers"))
             If iUsers = 0 Then
                 If fp_checkEval("BQ") = True Then
                     drwnew(2) = ""
@@ -156,7 +156,7 @@ Partial Public Class frmUserManagment
 
             ff_chknumOfUsers("WS", iInUse, 0, True, gs_WSFlavor)
             drwnew.Item(5) = iInUse
-            iUsers = iiif(dtWS.Rows(0).Item("NumofUsers"))
+            iUsers = ff_NullToZero(dtWS.Rows(0).Item("NumofUsers"))
             If iUsers = 0 Then
                 If fp_checkEval("WS") = True Then
                     drwnew(2) = ""
@@ -182,7 +182,7 @@ Partial Public Class frmUserManagment
             drwnew(4) = dtET.Rows(0).Item("InUse")
             ff_chknumOfUsers("ET", iInUse, 0, True, gs_ETFlavor)
             drwnew.Item(5) = iInUse
-            iUsers = iiif(dtET.Rows(0).Item("NumofUsers"))
+            iUsers = ff_NullToZero(dtET.Rows(0).Item("NumofUsers"))
             If iUsers = 0 Then
                 If fp_checkEval("ET") = True Then
                     drwnew(2) = ""
@@ -209,7 +209,7 @@ Partial Public Class frmUserManagment
             drwnew(4) = dtAG.Rows(0).Item("InUse")
             ff_chknumOfUsers("AG", iInUse, 0, True, gs_AGFlavor)
             drwnew.Item(5) = iInUse
-            iUsers = iiif(dtAG.Rows(0).Item("NumofUsers"))
+            iUsers = ff_NullToZero(dtAG.Rows(0).Item("NumofUsers"))
             If iUsers = 0 Then
                 If fp_checkEval("AG") = True Then
                     drwnew(2) = ""
@@ -237,7 +237,7 @@ Partial Public Class frmUserManagment
             drwnew(4) = dtCE.Rows(0).Item("InUse")
             ff_chknumOfUsers("CE", iInUse, 0, True, gs_CEFlavor)
             drwnew.Item(5) = iInUse
-            iUsers = iiif(dtCE.Rows(0).Item("NumofUsers"))
+            iUsers = ff_NullToZero(dtCE.Rows(0).Item("NumofUsers"))
             If iUsers = 0 Then
                 If fp_checkEval("CE") = True Then
                     drwnew(2) = ""
@@ -264,7 +264,7 @@ Partial Public Class frmUserManagment
             drwnew(1) = "Palm"
             drwnew(4) = dtPM.Rows(0).Item("InUse")
             ff_chknumOfUsers("PM", iInUse, 0, True, gs_PMFlavor)
-            iUsers = iiif(dtPM.Rows(0).Item("NumofUsers"))
+            iUsers = ff_NullToZero(dtPM.Rows(0).Item("NumofUsers"))
             If iUsers = 0 Then
                 If fp_checkEval("PM") = True Then
                     drwnew(2) = ""
@@ -294,7 +294,7 @@ Partial Public Class frmUserManagment
             drwnew(4) = dtAS.Rows(0).Item("InUse")
             ff_chknumOfUsers("AS", iInUse, 0, True, gs_ASFlavor)
             drwnew.Item(5) = iInUse
-            iUsers = iiif(dtAS.Rows(0).Item("NumofUsers"))
+            iUsers = ff_NullToZero(dtAS.Rows(0).Item("NumofUsers"))
             If iUsers = 0 Then
                 If fp_checkEval("AS") = True Then
                     drwnew(2) = ""

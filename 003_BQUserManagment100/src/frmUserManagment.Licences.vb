@@ -119,10 +119,10 @@ Partial Public Class frmUserManagment
                 foundRows = dtBQLicense.Select("LicKey <> '' AND ProductCode = '" & s_prodCodeE & "'")
                 '''' Enterprise Edition
                 If foundRows.Length > 0 Then
-                    dr.Item("LicKey") = iiifString(foundRows(0).Item("LicKey"))
+                    dr.Item("LicKey") = ff_NullToEmpty(foundRows(0).Item("LicKey"))
                     ' Only this edition shows zero licensed seats as a blank. The P, B and L
                     ' branches show 0.
-                    Dim iNumofUsersLic As Integer = iiif(foundRows(0).Item("NumofUsers"))
+                    Dim iNumofUsersLic As Integer = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     If iNumofUsersLic = 0 Then
                         dr.Item("NumofUsers") = ""
                     Else
@@ -136,7 +136,7 @@ Partial Public Class frmUserManagment
                     ' inumInUse is overwritten with the licensed seat count here, whatever
                     ' ff_chknumOfAssignedUsers left in it.
                     If foundRows(0).Item("LicKey") IsNot DBNull.Value Then
-                        inumInUse = iiif(foundRows(0).Item("NumofUsers"))
+                        inumInUse = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     End If
                     ' The "In Use" column shows users counted in BQUsers for this exact code, not
                     ' the licensed seats held in inumInUse.
@@ -153,13 +153,13 @@ Partial Public Class frmUserManagment
                 foundRows = dtBQLicense.Select("LicKey <> '' AND ProductCode = '" & s_prodCodeP & "'")
                 '''' Professional Edition
                 If foundRows.Length > 0 Then
-                    dr.Item("LicKey") = iiifString(foundRows(0).Item("LicKey"))
-                    dr.Item("NumofUsers") = iiif(foundRows(0).Item("NumofUsers"))
+                    dr.Item("LicKey") = ff_NullToEmpty(foundRows(0).Item("LicKey"))
+                    dr.Item("NumofUsers") = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     gs_BQFlavor = "P"
                     ff_chknumOfAssignedUsers(ls_productCodeReplace, iNumofAssignedUsers, inumInUse, "P")
                     iLoggedUsers = ff_LoggedUsers(s_prodCodeP)
                     If foundRows(0).Item("LicKey") IsNot DBNull.Value Then
-                        inumInUse = iiif(foundRows(0).Item("NumofUsers"))
+                        inumInUse = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     End If
                     dr.Item("InUse") = iLoggedUsers
                     dr.Item("Avail") = inumInUse - iNumofAssignedUsers
@@ -172,13 +172,13 @@ Partial Public Class frmUserManagment
                 foundRows = dtBQLicense.Select("LicKey <> '' AND ProductCode = '" & s_prodCodeB & "'")
                 '''' Business Edition
                 If foundRows.Length > 0 Then
-                    dr.Item("LicKey") = iiifString(foundRows(0).Item("LicKey"))
-                    dr.Item("NumofUsers") = iiif(foundRows(0).Item("NumofUsers"))
+                    dr.Item("LicKey") = ff_NullToEmpty(foundRows(0).Item("LicKey"))
+                    dr.Item("NumofUsers") = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     gs_BQFlavor = "B"
                     ff_chknumOfAssignedUsers(ls_productCodeReplace, iNumofAssignedUsers, inumInUse, "B")
                     iLoggedUsers = ff_LoggedUsers(s_prodCodeB)
                     If foundRows(0).Item("LicKey") IsNot DBNull.Value Then
-                        inumInUse = iiif(foundRows(0).Item("NumofUsers"))
+                        inumInUse = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     End If
                     dr.Item("InUse") = iLoggedUsers
                     dr.Item("Avail") = inumInUse - iNumofAssignedUsers
@@ -191,13 +191,13 @@ Partial Public Class frmUserManagment
                 foundRows = dtBQLicense.Select("LicKey <> '' AND ProductCode = '" & s_prodCodeL & "'")
                 '''' Limited Edition
                 If foundRows.Length > 0 Then
-                    dr.Item("LicKey") = iiifString(foundRows(0).Item("LicKey"))
-                    dr.Item("NumofUsers") = iiif(foundRows(0).Item("NumofUsers"))
+                    dr.Item("LicKey") = ff_NullToEmpty(foundRows(0).Item("LicKey"))
+                    dr.Item("NumofUsers") = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     gs_BQFlavor = "L"
                     ff_chknumOfAssignedUsers(ls_productCodeReplace, iNumofAssignedUsers, inumInUse, "L")
                     iLoggedUsers = ff_LoggedUsers(s_prodCodeL)
                     If foundRows(0).Item("LicKey") IsNot DBNull.Value Then
-                        inumInUse = iiif(foundRows(0).Item("NumofUsers"))
+                        inumInUse = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     End If
 
                     dr.Item("InUse") = iLoggedUsers
@@ -222,8 +222,8 @@ Partial Public Class frmUserManagment
                 '''' PM, CE, ET, AG
                 foundRows = dtBQLicense.Select("ProductCode = '" & s_prodCodeE & "'")
                 If foundRows.Length > 0 Then
-                    dr.Item("LicKey") = iiifString(foundRows(0).Item("LicKey"))
-                    Dim iNumofUsersLic As Integer = iiif(foundRows(0).Item("NumofUsers"))
+                    dr.Item("LicKey") = ff_NullToEmpty(foundRows(0).Item("LicKey"))
+                    Dim iNumofUsersLic As Integer = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     If iNumofUsersLic = 0 Then
                         dr.Item("NumofUsers") = ""
                     Else
@@ -235,7 +235,7 @@ Partial Public Class frmUserManagment
                     ff_chknumOfAssignedUsers(ls_productCodeReplace, iNumofAssignedUsers, inumInUse, "E")
                     iLoggedUsers = ff_LoggedUsers(s_prodCodeE)
                     If foundRows(0).Item("LicKey") IsNot DBNull.Value Then
-                        inumInUse = iiif(foundRows(0).Item("NumofUsers"))
+                        inumInUse = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     End If
                     dr.Item("InUse") = iLoggedUsers
                     dr.Item("Avail") = inumInUse - iNumofAssignedUsers
@@ -247,13 +247,13 @@ Partial Public Class frmUserManagment
 
                 foundRows = dtBQLicense.Select("ProductCode = '" & s_prodCodeP & "'")
                 If foundRows.Length > 0 Then
-                    dr.Item("LicKey") = iiifString(foundRows(0).Item("LicKey"))
-                    dr.Item("NumofUsers") = iiif(foundRows(0).Item("NumofUsers"))
+                    dr.Item("LicKey") = ff_NullToEmpty(foundRows(0).Item("LicKey"))
+                    dr.Item("NumofUsers") = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     gp_SetProductFlavorCodes(ls_productCodeReplace, "P")
                     ff_chknumOfAssignedUsers(ls_productCodeReplace, iNumofAssignedUsers, inumInUse, "P")
                     iLoggedUsers = ff_LoggedUsers(s_prodCodeP)
                     If foundRows(0).Item("LicKey") IsNot DBNull.Value Then
-                        inumInUse = iiif(foundRows(0).Item("NumofUsers"))
+                        inumInUse = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     End If
 
                     dr.Item("InUse") = iLoggedUsers
@@ -266,13 +266,13 @@ Partial Public Class frmUserManagment
 
                 foundRows = dtBQLicense.Select("ProductCode = '" & s_prodCodeB & "'")
                 If foundRows.Length > 0 Then
-                    dr.Item("LicKey") = iiifString(foundRows(0).Item("LicKey"))
-                    dr.Item("NumofUsers") = iiif(foundRows(0).Item("NumofUsers"))
+                    dr.Item("LicKey") = ff_NullToEmpty(foundRows(0).Item("LicKey"))
+                    dr.Item("NumofUsers") = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     gp_SetProductFlavorCodes(ls_productCodeReplace, "B")
                     ff_chknumOfAssignedUsers(ls_productCodeReplace, iNumofAssignedUsers, inumInUse, "B")
                     iLoggedUsers = ff_LoggedUsers(s_prodCodeB)
                     If foundRows(0).Item("LicKey") IsNot DBNull.Value Then
-                        inumInUse = iiif(foundRows(0).Item("NumofUsers"))
+                        inumInUse = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     End If
                     dr.Item("InUse") = iLoggedUsers
                     dr.Item("Avail") = inumInUse - iNumofAssignedUsers
@@ -284,13 +284,13 @@ Partial Public Class frmUserManagment
 
                 foundRows = dtBQLicense.Select("ProductCode = '" & s_prodCodeL & "'")
                 If foundRows.Length > 0 Then
-                    dr.Item("LicKey") = iiifString(foundRows(0).Item("LicKey"))
-                    dr.Item("NumofUsers") = iiif(foundRows(0).Item("NumofUsers"))
+                    dr.Item("LicKey") = ff_NullToEmpty(foundRows(0).Item("LicKey"))
+                    dr.Item("NumofUsers") = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     gp_SetProductFlavorCodes(ls_productCodeReplace, "L")
                     ff_chknumOfAssignedUsers(ls_productCodeReplace, iNumofAssignedUsers, inumInUse, "L")
                     iLoggedUsers = ff_LoggedUsers(s_prodCodeL)
                     If foundRows(0).Item("LicKey") IsNot DBNull.Value Then
-                        inumInUse = iiif(foundRows(0).Item("NumofUsers"))
+                        inumInUse = ff_NullToZero(foundRows(0).Item("NumofUsers"))
                     End If
 
                     dr.Item("InUse") = iLoggedUsers

@@ -45,7 +45,7 @@ Partial Public Class frmUserManagment
                     gf_GenericNonQueryExecute(sSql)
                     ' Available is paid seats minus Assigned, with a null or empty Assigned
                     ' counted as 0. For example, 10 paid and 3 assigned gives 7.
-                    grdSummary.Rows(grdSummaryActiveRow.Index).Cells("Available").Value = gvi_NumOfPaidUsers - iiif(grdSummary.Rows(grdSummaryActiveRow.Index).Cells("Assigned").Value)
+                    grdSummary.Rows(grdSummaryActiveRow.Index).Cells("Available").Value = gvi_NumOfPaidUsers - ff_NullToZero(grdSummary.Rows(grdSummaryActiveRow.Index).Cells("Assigned").Value)
                     bSetActiveColumn = False
                 Else
                     ' For other products the E, B and P rows are deleted before the insert, so
@@ -67,7 +67,7 @@ Partial Public Class frmUserManagment
                     gf_GenericNonQueryExecute(sSql)
                     'update the grid
                     grdSummary.Rows(grdSummaryActiveRow.Index).Cells("Users").Value = gvi_NumOfPaidUsers
-                    grdSummary.Rows(grdSummaryActiveRow.Index).Cells("Available").Value = gvi_NumOfPaidUsers - iiif(grdSummary.Rows(grdSummaryActiveRow.Index).Cells("Assigned").Value)
+                    grdSummary.Rows(grdSummaryActiveRow.Index).Cells("Available").Value = gvi_NumOfPaidUsers - ff_NullToZero(grdSummary.Rows(grdSummaryActiveRow.Index).Cells("Assigned").Value)
                     bSetActiveColumn = False
                 End If
 
@@ -104,7 +104,7 @@ Partial Public Class frmUserManagment
     ''' Treats DBNull and "" as 0.0 and converts anything else with CDbl. If the conversion throws,
     ''' the exception is swallowed and Nothing is returned.
     ''' </summary>
-    Private Function iiif(ByVal ob As Object) As Object
+    Private Function ff_NullToZero(ByVal ob As Object) As Object
         Try
 
             If ob Is DBNull.Value Then
@@ -124,7 +124,7 @@ Partial Public Class frmUserManagment
     ''' Treats DBNull and "" as an empty string and returns anything else as a string. If the
     ''' conversion throws, Nothing is returned.
     ''' </summary>
-    Private Function iiifString(ByVal ob As Object) As Object
+    Private Function ff_NullToEmpty(ByVal ob As Object) As Object
         Try
 
             If ob Is DBNull.Value Then
