@@ -9,17 +9,12 @@ Imports Microsoft.Win32
 Module DeclareRegistry
 
     Public Sub gp_WritetoReg(ByRef BufferString As String, ByRef TheKey As String, ByRef TheKeyValue As String)
-        Dim StrTemp As String
-        Dim StrTemp1 As String
         Dim objRegKey As RegistryKey
-
-        StrTemp = BufferString
-        StrTemp1 = TheKey
 
         ' CreateSubKey opens the key if it exists and creates the whole path if it does not, so
         ' the write works on first use.
-        objRegKey = Registry.CurrentUser.CreateSubKey(StrTemp)
-        objRegKey.SetValue(StrTemp1, TheKeyValue)
+        objRegKey = Registry.CurrentUser.CreateSubKey(BufferString)
+        objRegKey.SetValue(TheKey, TheKeyValue)
         objRegKey.Close()
 
     End Sub
@@ -29,11 +24,8 @@ Module DeclareRegistry
     Public Function gf_GetfromReg(ByRef keybuffer As String, ByRef KeyValue As String) As String
 
         Dim objRegKey As RegistryKey
-        Dim StrTemp As String
 
-        StrTemp = keybuffer
-
-        objRegKey = Registry.CurrentUser.OpenSubKey(StrTemp)
+        objRegKey = Registry.CurrentUser.OpenSubKey(keybuffer)
         If objRegKey Is Nothing Then
             gf_GetfromReg = ""
         Else
@@ -49,19 +41,15 @@ Module DeclareRegistry
     ''' This writes to the same key that gf_GetRegistryPrefs reads, so a value saved here overrides
     ''' the database fallback in gp_GetPreferences.
     ''' </summary>
-    Public Sub fp_SetRegistryPrefs(ByRef Form_Renamed As String, ByRef valtype As String, ByRef pref As String)
+    Public Sub fp_SetRegistryPrefs(ByRef frmname As String, ByRef valtype As String, ByRef pref As String)
 
         Dim objRegKey As RegistryKey
-        Dim StrTemp As String
         Dim strstr2 As String
-        Dim StrVal As Object
 
-        strstr2 = "Software\BRINOMEX\AS100\" & UCase(Trim(Form_Renamed))
+        strstr2 = "Software\BRINOMEX\AS100\" & UCase(Trim(frmname))
         objRegKey = Registry.CurrentUser.CreateSubKey(strstr2)
-        StrTemp = valtype
-        StrVal = pref
 
-        objRegKey.SetValue(StrTemp, StrVal)
+        objRegKey.SetValue(valtype, pref)
         objRegKey.Close()
 
     End Sub

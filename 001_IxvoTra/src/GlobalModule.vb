@@ -369,17 +369,7 @@ Partial Module GlobalModule
     End Function
 
     Public Function SYSGetComputerName() As String
-        Dim c As Integer, temp As String, tempLen As Integer
-        temp = Space(80)
-        tempLen = Len(temp)
-        temp = Environment.MachineName & Chr(0)
-        '
-        c = InStr(temp, Chr(0))
-        If c > 0 Then
-            SYSGetComputerName = Left(temp, c - 1)
-        Else
-            SYSGetComputerName = ""
-        End If
+        SYSGetComputerName = Environment.MachineName
     End Function
 
 

@@ -118,7 +118,7 @@ Module mdlGProc
     Public Const WM_GETMINMAXINFO As Integer = &H24
 
     '----- Select a color in common control dialog -----
-    Public Declare Function CHOOSECOLOR_Renamed Lib "comdlg32.dll" Alias "ChooseColorA" _
+    Public Declare Function ChooseColorA Lib "comdlg32.dll" _
         (ByRef pChoosecolor As CHOOSECOLOR) As Integer
 
     Public Declare Function RAHelp Lib "user32" Alias "WinHelpA" _
