@@ -102,7 +102,7 @@ Partial Module GlobalModule
 
         Dim databaseversion, Message As String
         On Error GoTo ERRTable
-        Dim Btempflag As Boolean
+        Dim bWinAuth As Boolean
         Dim cnOpen As OleDbConnection
         Dim objfrmDLg As New frmPwdinputDlg
         Dim sqlcmd As New OleDbCommand
@@ -118,9 +118,9 @@ Lp1:
         ' An empty registry value means SQL login; any other value is converted to Boolean, and
         ' True selects Windows integrated security.
         If DeclareRegistry.gf_GetfromReg("software\BRINOMEX\AS100", "WindowAuthentication") = "" Then
-            Btempflag = False
+            bWinAuth = False
         Else
-            Btempflag = DeclareRegistry.gf_GetfromReg("software\BRINOMEX\AS100", "WindowAuthentication")
+            bWinAuth = DeclareRegistry.gf_GetfromReg("software\BRINOMEX\AS100", "WindowAuthentication")
         End If
         ' The connection must be closed before its ConnectionString can be changed. The open/close
         ' counter used by gp_cnGlobal is not updated here.
@@ -217,7 +217,7 @@ ERRTable:
             End If
 222:
 
-            If Btempflag = True Then
+            If bWinAuth = True Then
                 gDeclartion.gs_ConnectString = "Provider=SQLOLEDB;Data Source=" & gDeclartion.gs_ServerName & ";Initial Catalog=" & gDeclartion.gs_InitialCatalog & ";Integrated Security = SSPI;"
             Else
                 ' This first connection uses the fixed SQL login only to read the stored password
@@ -287,7 +287,7 @@ ERRTable:
                     cmd = Nothing
                 End If
                 Err.Clear()
-                If Btempflag = True Then
+                If bWinAuth = True Then
                     gDeclartion.gs_ConnectString = "Provider=SQLOLEDB;Data Source=" & gDeclartion.gs_ServerName & ";Initial Catalog=" & gDeclartion.gs_InitialCatalog & ";Integrated Security = SSPI;"
                 Else
                     gDeclartion.gs_ConnectString = "Provider=SQLOLEDB;Data Source=" & gDeclartion.gs_ServerName & ";Initial Catalog=" & gDeclartion.gs_InitialCatalog & ";User ID=VelroVioSQL;Password=" & gDeclartion.gs_DBPassword
@@ -310,7 +310,7 @@ ERRTable:
                 cmd.Connection = cnOpen
                 cmd.ExecuteNonQuery()
 
-                If Btempflag = True Then
+                If bWinAuth = True Then
                     gDeclartion.gs_ConnectString = "Provider=SQLOLEDB;Data Source=" & gDeclartion.gs_ServerName & ";Initial Catalog=" & gDeclartion.gs_InitialCatalog & ";Integrated Security = SSPI;"
                 Else
                     gDeclartion.gs_ConnectString = "Provider=SQLOLEDB;Data Source=" & gDeclartion.gs_ServerName & ";Initial Catalog=" & gDeclartion.gs_InitialCatalog & ";User ID=VelroVioSQL;Password=" & gDeclartion.gs_DBPassword

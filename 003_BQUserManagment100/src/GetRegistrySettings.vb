@@ -39,14 +39,12 @@ Module GetRegistrySettings
             Dim RegFilterFrom As String
             Dim regfilteron As String
             Dim Path As String
-            Dim TempVar As String
             Dim FilterType As String
             Dim RegsFromString As String
             Dim RegsToString As String
             Dim FOLDERKEY As RegistryKey
             Dim valueR As Object
             For i = 0 To 2
-                TempVar = FormName
                 Select Case i
                     Case Is = 0 'Account To
                         FilterType = Trim(filtergroup) + "To"
@@ -55,7 +53,7 @@ Module GetRegistrySettings
                     Case Is = 2 'On
                         FilterType = Trim(filtergroup) + "On"
                 End Select
-                Path = "SOFTWARE\BRINOMEX\BQ100\" & Trim(TempVar) + "\Filter"
+                Path = "SOFTWARE\BRINOMEX\BQ100\" & Trim(FormName) + "\Filter"
                 FOLDERKEY = Registry.CurrentUser.OpenSubKey(Path)
                 ' If the Filter key does not exist, nothing is restored and the controls keep
                 ' their current contents.
@@ -113,9 +111,7 @@ Module GetRegistrySettings
         Try
             Dim TheValueString As String
             Dim Path As String
-            Dim TempVar As Object
             Dim FOLDERKEY As RegistryKey
-            TempVar = value
             Path = "SOFTWARE\BRINOMEX\BQ100\" & Trim(Form)
             '
             ' Load the Value of the variable from the registry
@@ -144,7 +140,6 @@ Module GetRegistrySettings
         ' **************************************************************
         Dim TheValueString As String
         Dim Path As String
-        Dim TempVar As String
         Dim FilterType As String
         'On From, To and On
         Dim FOLDERKEY As RegistryKey
@@ -152,8 +147,7 @@ Module GetRegistrySettings
             '
             ' Account Filters
             '
-            TempVar = FormName
-            Path = "SOFTWARE\BRINOMEX\BQ100\" & UCase(Trim(TempVar)) + "\Filter"
+            Path = "SOFTWARE\BRINOMEX\BQ100\" & UCase(Trim(FormName)) + "\Filter"
             FOLDERKEY = Registry.CurrentUser.CreateSubKey(Path)
             FilterType = UCase(Trim(filtergroup)) + "From"
             TheValueString = filterfrom
@@ -668,15 +662,12 @@ gp_GetPreferencesDropDowns_err:
 
         Dim TheValueString As String
         Dim Path As String
-        Dim TempVar As Object
 
         Dim FOLDERKEY As RegistryKey
-        TempVar = Form.Name
-        Path = "SOFTWARE\BRINOMEX\BQ100\" & UCase(Trim(TempVar))
+        Path = "SOFTWARE\BRINOMEX\BQ100\" & UCase(Trim(Form.Name))
         FOLDERKEY = Registry.CurrentUser.CreateSubKey(Path)
-        TempVar = "RECORDSOURCE"
         TheValueString = recordsource
-        FOLDERKEY.SetValue(TempVar, TheValueString)
+        FOLDERKEY.SetValue("RECORDSOURCE", TheValueString)
         FOLDERKEY.Close()
 
 
@@ -953,15 +944,12 @@ gp_GetPreferencesTWO_err:
         ' **************************************************************
         Dim TheValueString As String
         Dim Path As String
-        Dim TempVar As Object
         Dim FOLDERKEY As RegistryKey
         Try
-            TempVar = Form.Name
-            Path = "SOFTWARE\BRINOMEX\BQ100\" & UCase(Trim(TempVar))
+            Path = "SOFTWARE\BRINOMEX\BQ100\" & UCase(Trim(Form.Name))
             FOLDERKEY = Registry.CurrentUser.CreateSubKey(Path)
-            TempVar = "RECORDSORT"
             TheValueString = recordsource
-            FOLDERKEY.SetValue(TempVar, TheValueString)
+            FOLDERKEY.SetValue("RECORDSORT", TheValueString)
             FOLDERKEY.Close()
 
         Catch ex As Exception
