@@ -68,7 +68,7 @@ Public Class frmPassword
 	
 	Private Sub cmdok_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdok.Click
 Dim loginval As Boolean
-Dim ff As frmMain
+Dim tempMain As frmMain
         ' With an existing main window in re-login mode, the user is checked again and the
         ' remember settings are saved. Otherwise fp_Login runs the full sign-in and sets
         ' LoginSucess.
@@ -107,20 +107,20 @@ Dim ff As frmMain
         ' This method sets LoginSucess only through fp_Login. On the re-login path the value
         ' already held is used.
         If gDeclartion.LoginSucess Then
-            ff = New frmMain
+            tempMain = New frmMain
             Me.Visible = False
             Me.Close()
             gDeclartion.gs_loggedUser = txtid.Text.Trim()
             gDeclartion.gs_UserID = txtid.Text.Trim()
-            ' ff is a temporary frmMain, read for its security arrays and employee-control
+            ' tempMain is a temporary frmMain, read for its security arrays and employee-control
             ' checkbox, then disposed.
-            ff.gp_fillSecurityArrays()
-            If ff.ChkEmpControl.CheckState = CheckState.Unchecked Then
+            tempMain.gp_fillSecurityArrays()
+            If tempMain.ChkEmpControl.CheckState = CheckState.Unchecked Then
                 frmMain.FillWithEmployeecontrol()
             Else
                 frmMain.FillCombos()
             End If
-            ff.Dispose()
+            tempMain.Dispose()
         Else
             gDeclartion.gs_loggedUser = ""
         End If
@@ -144,24 +144,22 @@ Dim ff As frmMain
     ''' </summary>
     Friend Function fp_IsAssistantUser(ByVal userID As String) As Boolean
         Dim ln_cntRow As Integer
-        Dim count_Row As Object
-        Dim lRow As String
+        Dim sSQL As String
         ' SUPERVISOR skips the WebUsers check. Every other ID needs a row whose Misc1 equals
         ' the product code.
         If userID.ToUpper <> "SUPERVISOR" Then
-            lRow = "SELECT count(*) " & _
+            sSQL = "SELECT count(*) " & _
             "FROM WebUsers where EmployeeID=? " & _
             "And Misc1= ?"
             Dim cmd_count As OleDbCommand = _
-           New OleDbCommand(lRow, gDeclartion.cnGlobal)
+           New OleDbCommand(sSQL, gDeclartion.cnGlobal)
             ' OleDb binds ? placeholders by position, so these parameters must stay in query
             ' order. Their names are not used for binding.
             cmd_count.Parameters.AddWithValue("@EmployeeID", userID)
             cmd_count.Parameters.AddWithValue("@Misc1", TimeLockRegLic.gs_ProdCode)
-            count_Row = cmd_count.ExecuteScalar()
             ' Option Strict Off converts the scalar result to Integer here. A count of 0
             ' denies the login.
-            ln_cntRow = count_Row
+            ln_cntRow = cmd_count.ExecuteScalar()
             If ln_cntRow = 0 Then
                 MessageBox.Show(gDeclartion.gs_Employee_CusLabels(0) & " not marked as  VelroVio Assistant user. Login denied.", "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False

@@ -57,7 +57,7 @@ Public Class frmSyncPrompt
 
             'prepare the criteria string  for task
 
-            If chkTasks.CheckState = 1 Then
+            If chkTasks.CheckState = CheckState.Checked Then
                 ' Only the checked radio decides the filter. With none checked, the filter falls
                 ' back to every status. Combo and text values are pasted into the bracketed field
                 ' filter as they are.
@@ -97,7 +97,7 @@ Public Class frmSyncPrompt
 
             ' With none of these boxes checked, the range is the last 11 days up to today.
             ' Example: on day 20 of a month the range runs from day 9 to day 20.
-            If chk_Syncsettings.CheckState = 1 Or chkTasks.CheckState = 1 Or ChkAppointments.CheckState = 1 Then
+            If chk_Syncsettings.CheckState = CheckState.Checked Or chkTasks.CheckState = CheckState.Checked Or ChkAppointments.CheckState = CheckState.Checked Then
                 'Date range for app,task,contact
                 ld_StaticStartDate = dtp_startDate.Value
                 ld_staticEndDate = dtp_EndDate.Value
@@ -115,13 +115,13 @@ Public Class frmSyncPrompt
             ' folders in exactly this sequence.
             l_Message = "Please select the following folders " & vbCrLf
 
-            If ChkAppointments.CheckState = 1 Then
+            If ChkAppointments.CheckState = CheckState.Checked Then
                 l_Message = l_Message & " Calendar" & vbCrLf
             End If
-            If CHKCONTACTS.CheckState = 1 Then
+            If CHKCONTACTS.CheckState = CheckState.Checked Then
                 l_Message = l_Message & " Contacts" & vbCrLf
             End If
-            If chkTasks.CheckState = 1 Then
+            If chkTasks.CheckState = CheckState.Checked Then
                 l_Message = l_Message & " Tasks" & vbCrLf
             End If
             l_Message = l_Message & vbCrLf & " exactly in the above sequence from the next Pop-Up window."
@@ -129,14 +129,14 @@ Public Class frmSyncPrompt
             ' The pick-folders prompt is shown only when at least one type is selected and the
             ' default-folder option is off. With that option on, the stored entry IDs are passed
             ' to the loaders instead.
-            If (ChkAppointments.CheckState = 1 Or CHKCONTACTS.CheckState = 1 Or chkTasks.CheckState = 1) And chkOutlookFolder.CheckState = 0 Then
+            If (ChkAppointments.CheckState = CheckState.Checked Or CHKCONTACTS.CheckState = CheckState.Checked Or chkTasks.CheckState = CheckState.Checked) And chkOutlookFolder.CheckState = CheckState.Unchecked Then
                 MessageBox.Show(l_Message, "VelroVio Assistant 2009", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
             l_Message = Nothing
 
-            If ChkAppointments.CheckState = 1 Then
+            If ChkAppointments.CheckState = CheckState.Checked Then
                 Me.Refresh()
-                If chkOutlookFolder.CheckState = 1 Then
+                If chkOutlookFolder.CheckState = CheckState.Checked Then
                     ' An empty entry ID lets the user pick the folder; the loader hands its ID back.
                     If gp_LoadOutlookAppointmentRecords(_appointmentFolderEntryID) = False Then
                         SyncButton.Enabled = True
@@ -150,9 +150,9 @@ Public Class frmSyncPrompt
                 End If
             End If
             Me.Refresh()
-            If CHKCONTACTS.CheckState = 1 Then
+            If CHKCONTACTS.CheckState = CheckState.Checked Then
                 Me.Refresh()
-                If chkOutlookFolder.CheckState = 1 Then
+                If chkOutlookFolder.CheckState = CheckState.Checked Then
                     If gp_LoadOutlookContactsRecords(_ContactFolderEntryID) = False Then
                         SyncButton.Enabled = True
                         Exit Sub
@@ -164,9 +164,9 @@ Public Class frmSyncPrompt
                     End If
                 End If
             End If
-            If chkTasks.CheckState = 1 Then
+            If chkTasks.CheckState = CheckState.Checked Then
                 Me.Refresh()
-                If chkOutlookFolder.CheckState = 1 Then
+                If chkOutlookFolder.CheckState = CheckState.Checked Then
                     If gp_LoadOutlookTaskRecords(_TaskFolderEntryID) = False Then
                         SyncButton.Enabled = True
                         Exit Sub
@@ -233,7 +233,7 @@ Public Class frmSyncPrompt
     Private Sub chkTasks_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkTasks.CheckedChanged
         Dim l_Chk As String
         dtp_duedate.Visible = False
-        If chkTasks.CheckState = 1 Then
+        If chkTasks.CheckState = CheckState.Checked Then
             RB_status.Enabled = True
 
             RB_status.Checked = True
@@ -323,7 +323,7 @@ Public Class frmSyncPrompt
 
         gp_WritetoReg("software\BRINOMEX\AS100", l_RegKeyname, l_RegKey)
         l_Result = 0
-        If chk_remSyncSettings.CheckState = 1 Then
+        If chk_remSyncSettings.CheckState = CheckState.Checked Then
             If RB_status.Checked = True Then
                 l_RegKey = "Software\BRINOMEX\AS100\Sync"
                 l_RegKeyname = "RemPriority"
@@ -463,7 +463,7 @@ Public Class frmSyncPrompt
             End If
             ' The dates are stored only when appointments are selected, matching Load, which
             ' restores them only in that case.
-            If ChkAppointments.CheckState = 1 Then
+            If ChkAppointments.CheckState = CheckState.Checked Then
                 'dates for app  only to save
                 l_RegKey = "Software\BRINOMEX\AS100\Sync"
                 l_RegKeyname = "SyncStartDate"
@@ -597,8 +597,8 @@ Public Class frmSyncPrompt
         CHKCONTACTS.CheckState = gf_GetfromReg("software\BRINOMEX\AS100", "ChkSyncContact")
 
         'check is sync settings is remembered or not.if remember then reset all the sync settings.
-        If chk_remSyncSettings.CheckState = 1 Then
-            If chkTasks.CheckState = 1 Then
+        If chk_remSyncSettings.CheckState = CheckState.Checked Then
+            If chkTasks.CheckState = CheckState.Checked Then
                 ' Checked in the order Priority, % Complete, Due Date, Status. Only the flag saved
                 ' as "1" matches.
                 If (gf_GetfromReg("Software\BRINOMEX\AS100\Sync", "RemPriority")) = "1" Then
@@ -623,7 +623,7 @@ Public Class frmSyncPrompt
                     cmbStatus.Enabled = True
                 End If
             End If
-            If ChkAppointments.CheckState = 1 Then
+            If ChkAppointments.CheckState = CheckState.Checked Then
                 If gf_GetfromReg("Software\BRINOMEX\AS100\Sync", "SyncStartDate") <> "" Or gf_GetfromReg("Software\BRINOMEX\AS100\Sync", "SyncEndDate") <> "" Then
                     ' Start is set before end because the end handler compares against the start.
                     ' Setting them the other way round could reset a valid end date to now.
@@ -640,7 +640,7 @@ Public Class frmSyncPrompt
 
         ' Folder IDs and the default-folder option are restored only when settings are remembered.
         ' Otherwise the IDs stay empty.
-        If chk_remSyncSettings.CheckState = 1 Then
+        If chk_remSyncSettings.CheckState = CheckState.Checked Then
 
             l_id = gf_GetfromReg("Software\BRINOMEX\AS100\Sync", "AppFEID")
             _appointmentFolderEntryID = IIf(l_id = "", "", l_id)
